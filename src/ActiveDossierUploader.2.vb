@@ -108,15 +108,15 @@ Partial Public Class ActiveDossierUploader
     ''' set to Nothing, so a second call changes nothing further.
     ''' </summary>
     Sub StopUploading()
-        If (HasItemsInQueue(iQueueStates.WAITING)) Then
+        If (HasItemsInQueue(iQueueStatus.Queued)) Then
             AddToLog(String.Format("Uploading stopped"))
         End If
         If (Not oWebClientQueue Is Nothing) Then
 
-            Dim oRows As DataRow() = oTableQueue.Select("Status=" & iQueueStates.WAITING, "Rank ASC")
+            Dim oRows As DataRow() = oTableQueue.Select("Status=" & iQueueStatus.Queued, "Rank ASC")
             If (oRows.Length > 0) Then
                 For Each oRow As DataRow In oRows
-                    ChangeQueueStatus(oRow, iQueueStates.ERR, 0)
+                    ChangeQueueStatus(oRow, iQueueStatus.Error, 0)
                 Next
             End If
 
@@ -331,7 +331,7 @@ Partial Public Class ActiveDossierUploader
         CheckServerStatus()
         If (Not iOnline = 1) Then
             If (iOnline = 3) Then
-                ChangeServerStatus(iServerStates.ONLINE, True)
+                ChangeServerStatus(iServerStatus.Online, True)
             End If
         End If
         ADUSleep(1000)
@@ -339,13 +339,13 @@ Partial Public Class ActiveDossierUploader
             AddToLog("Manually uploading not possibile, Server is offline.", False)
             btnUploadManually.Enabled = True
             If (b) Then
-                ChangeServerStatus(iServerStates.OFFLINE_ATTN, True)
+                ChangeServerStatus(iServerStatus.OfflineByUser, True)
                 AddToLog("Changed back to Offline by User", False)
             End If
         Else
             UploadFromQueue()
             If (b) Then
-                ChangeServerStatus(iServerStates.OFFLINE_ATTN, True)
+                ChangeServerStatus(iServerStatus.OfflineByUser, True)
                 AddToLog("Changed back to Offline by User", False)
             End If
             btnUploadManually.Enabled = True
@@ -440,8 +440,8 @@ Partial Public Class ActiveDossierUploader
             Else
                 AddToLog(String.Format("Changed dossier to {0}.{1}", getUsername(oMF_FileDossier().Name), getRealm(oMF_FileDossier().Name)), True)
             End If
-            If (iOnline = iServerStates.ONLINE) Then
-                AddToQueue(iUploadTypes.Dossier, oMF_FileDossier().FullName, False)
+            If (iOnline = iServerStatus.Online) Then
+                AddToQueue(iQueueTypes.Dossier, oMF_FileDossier().FullName, False)
                 Try
                     oDateLastDossierDate = oMF_FileDossier().LastWriteTime
                 Catch ex As Exception
@@ -482,7 +482,7 @@ Partial Public Class ActiveDossierUploader
             FillATSQueue()
             ' When offline, DoExit ends the process here, so the remaining-files prompt is only
             ' reached while online.
-            If (iOnline <> iServerStates.ONLINE) Then
+            If (iOnline <> iServerStatus.Online) Then
                 DoExit()
             End If
         End If
@@ -490,9 +490,9 @@ Partial Public Class ActiveDossierUploader
         ' The count shown sums only dossier, battle-result and replay items, while HasItemsInQueue
         ' is called without a type.
         If (HasItemsInQueue()) Then
-            If (MsgBox(String.Format("There are {0} files remaining for upload", GetTypeItemCountFromnQueue(iUploadTypes.Dossier) + _
-                                                                                 GetTypeItemCountFromnQueue(iUploadTypes.Battle_Result) + _
-                                                                                 GetTypeItemCountFromnQueue(iUploadTypes.Replay) _
+            If (MsgBox(String.Format("There are {0} files remaining for upload", GetTypeItemCountFromnQueue(iQueueTypes.Dossier) + _
+                                                                                 GetTypeItemCountFromnQueue(iQueueTypes.BattleResult) + _
+                                                                                 GetTypeItemCountFromnQueue(iQueueTypes.Replay) _
                                      ) & vbCrLf & vbCrLf & _
                               "Do you want to upload the remaining files?" & vbCrLf, vbQuestion + vbYesNo, Me.Text) = vbYes) Then
                 bConfirmedExit = True
@@ -597,7 +597,7 @@ Partial Public Class ActiveDossierUploader
         tsOpen.Enabled = IIf(Me.Visible, False, True)
         oContextMenue.Items.Add("-")
 
-        If (iOnline = iServerStates.ONLINE) Then
+        If (iOnline = iServerStatus.Online) Then
             Dim tsOffline As New ToolStripMenuItem("Go O&ffline")
             tsOffline.Image = My.Resources.nav_plain_red_16
             AddHandler tsOffline.Click, AddressOf oGoOffline_Click
@@ -807,17 +807,17 @@ Partial Public Class ActiveDossierUploader
         ' When online, this goes offline and stores Offline=1. When checking or offline, it runs a
         ' connection check, and only a successful one stores Offline=0 and checks for new
         ' versions.
-        If (iOnline = iServerStates.ONLINE) Then
-            ChangeServerStatus(iServerStates.OFFLINE_ATTN, False)
+        If (iOnline = iServerStatus.Online) Then
+            ChangeServerStatus(iServerStatus.OfflineByUser, False)
             MyITSet("Offline", "1")
-        ElseIf ((iOnline = iServerStates.CHECKING) Or (iOnline = iServerStates.OFFLINE_ATTN)) Then
+        ElseIf ((iOnline = iServerStatus.Checking) Or (iOnline = iServerStatus.OfflineByUser)) Then
             AddToLog("Trying to connect...")
             oLastCheck = Date.Now.AddDays(-1)
-            ChangeServerStatus(iServerStates.CHECKING, False)
+            ChangeServerStatus(iServerStatus.Checking, False)
             CheckServerStatus()
-            If (iOnline = iServerStates.CHECKING) Then
+            If (iOnline = iServerStatus.Checking) Then
                 AddToLog("Offline: Have to stay offline, but will check for connectivity regulary")
-            ElseIf (iOnline = iServerStates.ONLINE) Then
+            ElseIf (iOnline = iServerStatus.Online) Then
                 MyITSet("Offline", "0")
                 CheckForNewVersionADU()
                 CheckForNewVersionMods()
@@ -843,7 +843,7 @@ Partial Public Class ActiveDossierUploader
                 ' than the value read earlier.
                 oMF_FileDossier().Refresh()
                 If (oDateLastDossierDate <> oMF_FileDossier().LastWriteTime) Then
-                    AddToQueue(iUploadTypes.Dossier, oMF_FileDossier().FullName, True)
+                    AddToQueue(iQueueTypes.Dossier, oMF_FileDossier().FullName, True)
                     oDateLastDossierDate = oMF_FileDossier().LastWriteTime
                     oDateLastDossierUpload = Date.Now
                 Else

@@ -258,7 +258,7 @@ Partial Public Class ActiveDossierUploader
                     If HasFileBeenSendet(md5Name) Then Continue For
                     If Not CheckForNulledBattleResultFile(fil) Then Continue For
 
-                    AddToQueue(iQueueTypes.BattleResult_File, fil.FullName, False)
+                    AddToQueue(iQueueTypes.BattleResult, fil.FullName, False)
                 Next
             Next
 
@@ -272,7 +272,7 @@ Partial Public Class ActiveDossierUploader
                     If HasFileBeenSendet(md5Name) Then Continue For
                     If Not CheckForNulledBattleResultFile(fil) Then Continue For
 
-                    AddToQueue(iQueueTypes.BattleResult_File, fil.FullName, False)
+                    AddToQueue(iQueueTypes.BattleResult, fil.FullName, False)
                 Next
             End If
         End If

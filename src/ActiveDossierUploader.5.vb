@@ -55,7 +55,7 @@ Partial Public Class ActiveDossierUploader
 
         Dim sFile As String = sFolder
 
-        Dim oEnc As Text.Encoding = Text.Encoding.UTF8
+        Dim oEnc As System.Text.Encoding = System.Text.Encoding.UTF8
 
         sFile = oEnc.GetString(TextStringToByteArray(ByteArrayToTextString(Base32.FromBase32String(sFile))))
         If sFile.Contains(";") Then
@@ -422,7 +422,7 @@ Partial Public Class ActiveDossierUploader
         ' The account field is converted back from the byte-per-character text into a UTF-8
         ' string.
         If bEncode = True Then
-            sReturn(1) = Text.Encoding.UTF8.GetString(TextStringToByteArray(sReturn(1)))
+            sReturn(1) = System.Text.Encoding.UTF8.GetString(TextStringToByteArray(sReturn(1)))
         End If
 
         ' A dossier whose account decodes to this name always gets this fixed server.

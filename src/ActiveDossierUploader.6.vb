@@ -75,7 +75,7 @@ Partial Public Class ActiveDossierUploader
             oWebClientQueue = New ADUWebClient()
 
             AddToLog("Uploading " + System.Enum.GetName(GetType(iQueueTypes), oNextEntry("Type")) + ": " + oNextEntry("FileShort").ToString, False)
-            ChangeStatus(iStatus.Uploading)
+            ChangeStatus(iStates.Uploading)
             Application.DoEvents()
 
             oWebClientQueue.setContentType = "application/octet-stream"
@@ -135,13 +135,13 @@ Partial Public Class ActiveDossierUploader
             If lastError.Length > 0 Then
                 Dim oEx As Exception = oWebClientQueue.getLastErrorException
                 If TypeOf oEx Is WebException Then
-                    ChangeStatus(iStatus.Error)
+                    ChangeStatus(iStates.Errors)
                     AddToLog("Error: WE " + oEx.Message.ToString, False)
                     bCancel = True
                     HandleCancel()
                     ChangeQueueStatus(oFileInfo.FullName, iQueueStatus.Error)
                 ElseIf TypeOf oEx Is FileNotFoundException Then
-                    ChangeStatus(iStatus.Error)
+                    ChangeStatus(iStates.Errors)
                     AddToLog("Error: NF " + oEx.Message.ToString, False)
                     bCancel = True
                     HandleCancel()
@@ -149,7 +149,7 @@ Partial Public Class ActiveDossierUploader
                     AddToLog("File does not exists, removing from queue.", False)
                     ChangeQueueStatus(oNextEntry, iQueueStatus.NotFound, 0)
                 Else
-                    ChangeStatus(iStatus.Error)
+                    ChangeStatus(iStates.Errors)
                     AddToLog("Error: EX " + oEx.Message.ToString, False)
                     bCancel = True
                     HandleCancel()
@@ -229,12 +229,12 @@ Partial Public Class ActiveDossierUploader
                     AddToLog("Error: Processing XML output: " + ex.Message.ToString, True)
                     Console.WriteLine(sResponse)
                     ChangeQueueStatus(oUploadingRow, iQueueStatus.Error, 0)
-                    ChangeStatus(iStatus.Error)
+                    ChangeStatus(iStates.Errors)
                     bRetry = False
                     btnVisit.Focus()
                     iErrors = 0
                     btnUploadManually.Enabled = True
-                    ChangeStatus(iStatus.Error)
+                    ChangeStatus(iStates.Errors)
                     FillAndUploadQueues(11, True, False)
                     Exit Sub
                 End Try
@@ -259,7 +259,7 @@ Partial Public Class ActiveDossierUploader
                         ParseQuickResult(sPAURL, oUploadingRow)
 
                         ChangeQueueStatus(oUploadingRow, iQueueStatus.Uploaded, 0)
-                        ChangeStatus(iStatus.Uploaded)
+                        ChangeStatus(iStates.Ok)
 
                         ' The switch happens above 1000 but divides by 1024, so 1010 kbit/s shows
                         ' as "1.0 Mbit/s" and 900 shows as "900 kbit/s".
@@ -288,23 +288,23 @@ Partial Public Class ActiveDossierUploader
                     Case 3
                         AddToLog("Error: Dossier from unknown Server", False)
                         ChangeQueueStatus(oUploadingRow, iQueueStatus.Error, 0)
-                        ChangeStatus(iStatus.Error)
+                        ChangeStatus(iStates.Errors)
                         bRetry = False
                         btnVisit.Focus()
                         iErrors = 0
                         btnUploadManually.Enabled = True
-                        ChangeStatus(iStatus.Error)
+                        ChangeStatus(iStates.Errors)
                         FillAndUploadQueues(11, True, False)
                         Exit Sub
                     Case 5
                         AddToLog("Error: Bad Token. Verify you are using the token you got from jalvaVex by visiting http://www.tokens.example/token.php", False)
                         ChangeQueueStatus(oUploadingRow, iQueueStatus.Error, 0)
-                        ChangeStatus(iStatus.Error)
+                        ChangeStatus(iStates.Errors)
                         bRetry = False
                         btnVisit.Focus()
                         iErrors = 0
                         btnUploadManually.Enabled = True
-                        ChangeStatus(iStatus.Error)
+                        ChangeStatus(iStates.Errors)
                         FillAndUploadQueues(11, True, False)
                         Exit Sub
                     Case 6
@@ -334,12 +334,12 @@ Partial Public Class ActiveDossierUploader
                         End Try
 
                         AddToLog("Error: Cannot upload faile, reason: " + sFileMessage, False)
-                        ChangeStatus(iStatus.Error)
+                        ChangeStatus(iStates.Errors)
                         bRetry = False
                         btnVisit.Focus()
                         iErrors = 0
                         btnUploadManually.Enabled = True
-                        ChangeStatus(iStatus.Error)
+                        ChangeStatus(iStates.Errors)
                         FillAndUploadQueues(11, True, False)
                         Exit Sub
                     Case Else

@@ -85,6 +85,11 @@ Partial Public Class ActiveDossierUploader
 		Errors = 3
 		Monitoring = 4
 		Critical = 5
+		GREEN = 1
+		YELLOW = 2
+		RED = 3
+		DOSSIER = 4
+		STOPPED = 5
 	End Enum
 
 	Enum iQueueStatus
@@ -94,6 +99,11 @@ Partial Public Class ActiveDossierUploader
 		Retry = 3
 		Failed = 4		' Failed
 		Corrupt = 5		' Done with Error
+		Queued = 0
+		Uploaded = 2
+		[Error] = 3
+		NotFound = 5
+		Automatic = 6
 	End Enum
 
 	Enum iQueueTypes
@@ -103,6 +113,7 @@ Partial Public Class ActiveDossierUploader
 		Replay = 3
 		ATS = 4
 		ReplayWoWS = 5
+		Log_File = 6
 	End Enum
 #End Region
 
