@@ -127,7 +127,7 @@ Partial Public Class ActiveDossierUploader
         End Try
     End Sub
 
-    Public Sub oWebAutoUpdate_DownloadProgressChanged(ByVal sender As Object, ByVal e As System.Net.DownloadProgressChangedEventArgs)
+    Public Sub oWebAutoUpdate_DownloadProgressChanged(ByVal sender As Object, ByVal e As System.Net.DownloadProgressChangedEventArgs) Handles oWebAutoUpdate.DownloadProgressChanged
         Dim percent As Object = Convert.ToInt32(Math.Floor(CDec(CInt(e.BytesReceived / e.TotalBytesToReceive * 100)) / 10) * 10)
 
         If Not iOldPercent = percent Then
@@ -142,7 +142,17 @@ Partial Public Class ActiveDossierUploader
         Application.DoEvents()
     End Sub
     Public Sub oWebAutoUpdate_DownloadFileCompleted(sender As Object, e As System.ComponentModel.AsyncCompletedEventArgs) Handles oWebAutoUpdate.DownloadFileCompleted
-
+        ' The downloaded exe takes over; on any failure the old one is put back.
+        Try
+            If e.Error IsNot Nothing Then Throw e.Error
+            If e.Cancelled Then Throw New OperationCanceledException
+            Process.Start(sEXE_L)
+        Catch ex As Exception
+            AddToLog("Error: " & ex.Message.ToString, False)
+            RestoreADU()
+            Return
+        End Try
+        DoExit()
     End Sub
 
     Public Sub RestoreADU()
@@ -172,11 +182,11 @@ Partial Public Class ActiveDossierUploader
 
     Public Sub BackupFile(ByVal sSource As String, ByVal iType As Integer)
         For Each sDontCache As String In sDontCaches
-            If sSource.Contains(sDontCache) Then Return
+            If sSource.Replace("/", "\").Contains(sDontCache) Then Return
         Next
         If Not File.Exists(sSource) Then Return
         If Not CBool(cRegistry.MyITGet("Backup")) Then Return
-        If Not CBool(cRegistry.MyITGet("Backup" & System.Enum.GetName(GetType(iQueueTypes), iType))) Then Return
+        If Not CBool(cRegistry.MyITGet("Backup" & System.Enum.GetName(GetType(iQueueTypes), iType) & IIf(iType = iQueueTypes.Dossier, String.Empty, "s"))) Then Return
 
         Dim sBackupDirectory As String = cRegistry.MyITGet("BackupDirectory")
 

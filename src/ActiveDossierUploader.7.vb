@@ -11,7 +11,7 @@ Partial Public Class ActiveDossierUploader
     Public Sub BackupOfflineFile(ByVal sSource As String, ByVal iType As Integer)
         ' Any source path containing one of the sDontCaches strings is never backed up.
         For Each ex As String In sDontCaches
-            If sSource.Contains(ex) Then
+            If sSource.Replace("/", "\").Contains(ex) Then
                 Exit Sub
             End If
         Next
@@ -348,7 +348,7 @@ Partial Public Class ActiveDossierUploader
         ' Testing if file has been Uploaded sucsessfull with this MD5, Offline files will be skipped.
         If Not bIgnoreMD5 And (iType = iQueueTypes.Replay Or iType = iQueueTypes.BattleResult) Then
             If HasFileBeenSendet(sMD5) Then
-                If sFile.Contains("\OfflineBackup\") Then
+                If sFile.Replace("/", "\").Contains("\OfflineBackup\") Then
                     DeleteFile(sFile)
                 End If
                 Exit Sub
@@ -364,13 +364,13 @@ Partial Public Class ActiveDossierUploader
             Dim tmpInstalledRealm As String = getRealm()
 
             If Not tmpRealmUsername = tmpInstalledAccount Or Not tmpRealmName = tmpInstalledRealm Then
-                sShortname = String.Format("{0}.{1} ({2}.{3}) {4}", tmpInstalledAccount, tmpInstalledRealm, tmpRealmUsername, tmpRealmName, IIf(sFile.Contains("\OfflineBackup\"), " - offline", String.Empty))
+                sShortname = String.Format("{0}.{1} ({2}.{3}) {4}", tmpInstalledAccount, tmpInstalledRealm, tmpRealmUsername, tmpRealmName, IIf(sFile.Replace("/", "\").Contains("\OfflineBackup\"), " - offline", String.Empty))
             Else
-                sShortname = String.Format("{0}.{1} {2}", tmpInstalledAccount, tmpInstalledRealm, IIf(sFile.Contains("\OfflineBackup\"), " - offline", String.Empty))
+                sShortname = String.Format("{0}.{1} {2}", tmpInstalledAccount, tmpInstalledRealm, IIf(sFile.Replace("/", "\").Contains("\OfflineBackup\"), " - offline", String.Empty))
             End If
 
         Else
-            sShortname = String.Format("{0} {1}", sShortname, IIf(objFileInfo.FullName.Contains("\OfflineBackup\"), " - offline", String.Empty))
+            sShortname = String.Format("{0} {1}", sShortname, IIf(objFileInfo.FullName.Replace("/", "\").Contains("\OfflineBackup\"), " - offline", String.Empty))
         End If
 
         AddToLog("Add to Queue: " & objFileInfo.Name, True)
@@ -383,7 +383,7 @@ Partial Public Class ActiveDossierUploader
         oRow("Status") = iStatus
         oRow("StatusName") = System.Enum.GetName(GetType(iQueueStatus), iStatus)
         ' Offline dossiers get rank 1 so they are sent before newer entries.
-        If sFile.Contains("\OfflineBackup\") And iType = iQueueTypes.Dossier Then
+        If sFile.Replace("/", "\").Contains("\OfflineBackup\") And iType = iQueueTypes.Dossier Then
             oRow("Rank") = 1
         Else
             oRow("Rank") = Me.iQueueNumber
@@ -400,7 +400,7 @@ Partial Public Class ActiveDossierUploader
         ' the backup copy.
         If (Me.iOnline = 0 Or Me.iOnline = 3 Or iType = iQueueTypes.BattleResult) Then
             BackupOfflineFile(objFileInfo.FullName, iType)
-            If Not sFile.Contains("\OfflineBackup\") Then
+            If Not sFile.Replace("/", "\").Contains("\OfflineBackup\") Then
                 ' The row for the live-folder file is dropped so that only the OfflineBackup copy
                 ' stays queued. Select skips deleted rows, so the same MD5 can be queued again
                 ' through the cache scan.
@@ -415,7 +415,7 @@ Partial Public Class ActiveDossierUploader
         PrintQueueToGrid()
         If iStatus <> iQueueStatus.Automatic Then
             AddToLog("File added for upload: " & sShortname, False)
-            AddToLog("File added for upload: " & objFileInfo.FullName & IIf(sFile.Contains("\OfflineBackup\"), " - offline", String.Empty), True)
+            AddToLog("File added for upload: " & objFileInfo.FullName & IIf(sFile.Replace("/", "\").Contains("\OfflineBackup\"), " - offline", String.Empty), True)
         End If
         If Not (HasItemsInQueue(iQueueStatus.Uploading) Or HasItemsInQueue(iQueueStatus.Error)) Then
         End If
@@ -511,7 +511,7 @@ Partial Public Class ActiveDossierUploader
             End If
             If iNewStatus = 2 Then
                 'find out if Path contains \offlinebackup\ and delte file depending on type.
-                If oRow.Item("File").ToString.Contains("\OfflineBackup\") Then
+                If oRow.Item("File").ToString.Replace("/", "\").Contains("\OfflineBackup\") Then
                     DeleteFile(oRow.Item("File").ToString)
                 End If
 

@@ -585,7 +585,7 @@ Public Class Configuration
         ActiveDossierUploader.StartBrowser("http://www.jalvavex.net/brr")
     End Sub
 
-    Private Sub lblInfoATS_LinkClicked(sender As Object, e As LinkLabelLinkClickedEventArgs)
+    Private Sub lblInfoATS_LinkClicked(sender As Object, e As LinkLabelLinkClickedEventArgs) Handles lblInfoATS.LinkClicked
         ' Starts the browser with a link to a specified page.
         ActiveDossierUploader.StartBrowser("http://www.jalvavex.net/ats")
     End Sub

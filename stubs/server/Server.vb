@@ -30,7 +30,7 @@ Module Server
         Console.WriteLine(oContext.Request.HttpMethod & " " & oContext.Request.Url.ToString)
         If sPath.EndsWith("/upload_check/xml/") Then
             Reply(oContext, "<response><status>0</status></response>")
-        ElseIf oContext.Request.HttpMethod = "PUT" AndAlso sParts.Length = 7 AndAlso sParts(0) = "upload_file" Then
+        ElseIf oContext.Request.HttpMethod = "PUT" AndAlso sParts.Length = 6 AndAlso sParts(0) = "upload_file" Then
             Dim sType As String = sParts(1), sRealm As String = sParts(2), sUser As String = sParts(3)
             Dim oBody As New MemoryStream
             oContext.Request.InputStream.CopyTo(oBody)
