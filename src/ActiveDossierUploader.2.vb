@@ -458,7 +458,7 @@ Partial Public Class ActiveDossierUploader
     ''' When the background setting is on, closing is cancelled and the window goes to the tray.
     ''' DoExit then ends the process.
     ''' </summary>
-    Private Sub MyBase_Closing(ByVal Source As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.Closing
+    Private Sub MyBase_Closing(ByVal Source As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles Me.Closing
         If (MyITGet("EnableExitMoveToBackground")) Then
             e.Cancel = True
             MoveToTray()

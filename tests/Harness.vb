@@ -17,11 +17,12 @@ Public Class Harness
     Public Shared ReadOnly sDossier As String = "NRXWO2LOFVWWC43UMVZC453POJWGI33GORQW423TFZSXKORSGAYDCNR3KRSXG5CQNRQXSZLS.dat"
     Private Shared oServer As Process
     Private Shared sServerToken As String = Nothing
+    Private Shared iPort As Integer = 0
     Private Shared oInvoker As Control
 
     Private Shared Function FindRoot() As String
         Dim sDir As String = AppDomain.CurrentDomain.BaseDirectory
-        While Not Directory.Exists(Path.Combine(sDir, "stubs"))
+        While sDir.Length > 1 AndAlso Not Directory.Exists(Path.Combine(sDir, "stubs"))
             sDir = Path.GetDirectoryName(sDir.TrimEnd("/"c))
         End While
         Return sDir
@@ -88,13 +89,15 @@ Public Class Harness
         If oServer IsNot Nothing AndAlso sServerToken = sToken Then Return
         If oServer IsNot Nothing Then oServer.Kill() : oServer.WaitForExit()
         If Not Directory.Exists(sWww) Then CopyFolder(Path.Combine(sRoot, "stubs", "server", "data"), sWww)
-        Dim oListener As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
-        oListener.Start()
-        Dim iPort As Integer = CType(oListener.LocalEndpoint, Net.IPEndPoint).Port
-        oListener.Stop()
+        If iPort = 0 Then
+            Dim oListener As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
+            oListener.Start()
+            iPort = CType(oListener.LocalEndpoint, Net.IPEndPoint).Port
+            oListener.Stop()
+            AddHandler AppDomain.CurrentDomain.ProcessExit, Sub() oServer.Kill()
+        End If
         oServer = Process.Start(New ProcessStartInfo("mono", String.Format("""{0}"" {1} ""{2}"" ""{3}"" {4}", Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "AduServer.exe"), iPort, sWww, sUploads, sToken)) With {.UseShellExecute = False, .RedirectStandardOutput = True})
         oServer.StandardOutput.ReadLine()
-        AddHandler AppDomain.CurrentDomain.ProcessExit, Sub() oServer.Kill()
         sServerToken = sToken
         Environment.SetEnvironmentVariable("http_proxy", "http://127.0.0.1:" & iPort)
     End Sub
@@ -139,6 +142,7 @@ Public Class Harness
                 cRegistry.MyITSet(oList(i), oList(i + 1))
             Next
         Next
+        Microsoft.Win32.Registry.CurrentUser.OpenSubKey("Software\ActiveDossierUploader").Flush()
     End Sub
 
     ''' <summary>Starts the program's form as the program does and waits until Shown has run.</summary>
@@ -186,11 +190,41 @@ Public Class Harness
     End Sub
 
     Private Shared Sub ChildScenario(ByVal sScenario As String)
+        Dim oTimer As New Timer With {.Interval = 200}
+        AddHandler oTimer.Tick, Sub()
+                                    For Each oForm As Form In System.Windows.Forms.Application.OpenForms
+                                        If oForm.GetType.Name = "MessageBoxForm" Then oForm.DialogResult = DialogResult.Yes
+                                        If TypeOf oForm Is ReportError Then
+                                            Console.WriteLine(CType(oForm, ReportError).txtError.Text)
+                                            oForm.Invoke(CType(Sub() CType(oForm, ReportError).btnOK.PerformClick(), MethodInvoker))
+                                        End If
+                                    Next
+                                End Sub
+        oTimer.Start()
         Select Case sScenario
             Case "exit"
                 ADU.btnExit.PerformClick()
             Case "update"
                 ADU.btnUpdateADU.PerformClick()
+            Case "reset"
+                OnDialog("Configuration", Sub(f) CType(f, Configuration).btnReset.PerformClick())
+                ADU.btnConfiguration.PerformClick()
+            Case "error"
+                Dim oThread As New Threading.Thread(Sub() Throw New InvalidOperationException("Test fault 20"))
+                oThread.Start()
         End Select
     End Sub
+
+    ''' <summary>
+    ''' Starts the program as a child process on a copy of the build in sDir, with its own HOME
+    ''' holding a copy of the current settings, and the scenario named sScenario.
+    ''' </summary>
+    Public Shared Function Child(ByVal sScenario As String, ByVal sDir As String) As Process
+        CopyFolder(AppDomain.CurrentDomain.BaseDirectory.TrimEnd("/"c), sDir)
+        Dim sHome As String = Path.Combine(sDir, "home")
+        CopyFolder(Path.Combine(Environ("HOME"), ".mono"), Path.Combine(sHome, ".mono"))
+        Dim oInfo As New ProcessStartInfo("mono", String.Format("""{0}"" {1}", Path.Combine(sDir, "ActiveDossierUploader.Tests.exe"), sScenario)) With {.UseShellExecute = False, .RedirectStandardOutput = True}
+        oInfo.EnvironmentVariables("HOME") = sHome
+        Return Process.Start(oInfo)
+    End Function
 End Class
