@@ -43,6 +43,8 @@ Public Class Harness
                                                    oInvoker = New Control
                                                    oInvoker.CreateControl()
                                                    oReady.Set()
+                                                   ' Messages that reach a form disposed by Fresh must not end this loop.
+                                                   AddHandler System.Windows.Forms.Application.ThreadException, Sub(s, e) Console.WriteLine(e.Exception.Message)
                                                    System.Windows.Forms.Application.Run()
                                                End Sub)
             oThread.IsBackground = True

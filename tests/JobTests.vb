@@ -337,4 +337,116 @@ Public Class JobTests
         Assert.Contains("Test fault 20", sOutput)
     End Sub
 
+    <Fact>
+    Public Sub Job12_UpdateStartsTheNewExeOrRestoresTheOldOne()
+        StartServer()
+        Fresh()
+        Dim sServed As String = Path.Combine(sWww, "download", "ActiveDossierUploader.exe")
+        Dim bOld() As Byte = File.ReadAllBytes(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "ActiveDossierUploader.Tests.exe"))
+        If File.Exists(sServed) Then File.Delete(sServed)
+        Dim sDir As String = Path.Combine(sGame, "child1")
+        Dim oChild As Process = Child("update", sDir)
+        Dim sLog As String = String.Empty
+        For i As Integer = 1 To 600
+            Threading.Thread.Sleep(100)
+            For Each sFile As String In Directory.GetFiles(Path.Combine(sDir, "home", ".config", "ActiveDossierUploader"), "*.log")
+                sLog = File.ReadAllText(sFile)
+            Next
+            If sLog.Contains("Restoring...") AndAlso sLog.Contains(": Done") Then Exit For
+        Next
+        oChild.Kill()
+        Assert.Contains("Error: Cannot start updated ADU", sLog)
+        Assert.Equal(bOld, File.ReadAllBytes(Path.Combine(sDir, "ActiveDossierUploader.Tests.exe")))
+
+        Directory.CreateDirectory(Path.GetDirectoryName(sServed))
+        File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "ActiveDossierUploader.exe"), sServed)
+        sDir = Path.Combine(sGame, "child2")
+        Dim sExe As String = Path.Combine(sDir, "ActiveDossierUploader.Tests.exe")
+        Assert.True(Child("update", sDir).WaitForExit(120000))
+        Assert.Equal(bOld, File.ReadAllBytes(sExe & "_OLD"))
+        Assert.Equal(File.ReadAllBytes(sServed), File.ReadAllBytes(sExe))
+        Dim oStarted As New List(Of Integer)
+        For Each sProc As String In Directory.GetDirectories("/proc")
+            Try
+                If File.ReadAllText(Path.Combine(sProc, "cmdline")).Contains(sExe) Then oStarted.Add(CInt(Path.GetFileName(sProc)))
+            Catch ex As Exception
+            End Try
+        Next
+        For Each iPid As Integer In oStarted
+            Process.GetProcessById(iPid).Kill()
+        Next
+        Assert.NotEmpty(oStarted)
+    End Sub
+
+    <Fact>
+    Public Sub Rules_DossierNamesDecodeWithDatePrefixAndFailSafely()
+        StartServer()
+        Fresh()
+        Start()
+        UI(Sub()
+               Assert.Equal({"login-master.worldoftanks.eu:20016", "TestPlayer"}, ADU.GetNameFromDossier("20170101_1200_" & sDossier, False, True))
+               Assert.Equal({"?", "?"}, ADU.GetNameFromDossier("not-base32!.dat", False, True))
+           End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub Rules_FilterLoginsMapsHostsToTheirMasterExceptKoreaAndChina()
+        StartServer()
+        Fresh()
+        Start()
+        UI(Sub()
+               Dim sPeriphery As String = Base32.ToBase32String(Text.Encoding.UTF8.GetBytes("login.p2.worldoftanks.eu:20016;TestPlayer"), True) & ".dat"
+               Assert.Equal(sDossier, ADU.FilterLogins(sPeriphery))
+               Assert.True(ADU.lblRedirect.Visible)
+               Assert.Equal("login.p1.worldoftanks.kr;TestPlayer.dat", ADU.FilterLogins("login.p1.worldoftanks.kr;TestPlayer.dat"))
+           End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub Rules_PollingAndThrottleSettingsAreBounded()
+        StartServer()
+        Fresh()
+        Start()
+        UI(Sub()
+               For Each oCase In {({"3", 30}), ({"5", 5}), ({"abc", 60}), ({"0", 30})}
+                   cRegistry.MyITSet("PollingInterval", oCase(0))
+                   Assert.Equal(oCase(1), ADU.GetPollingInterval())
+               Next
+               For Each oCase In {({"9", 6}), ({"-2", 1}), ({"0", 1}), ({"x", 1})}
+                   cRegistry.MyITSet("ThrottleSpeed", oCase(0))
+                   Assert.Equal(oCase(1), ADU.GetThrottleSpeed())
+               Next
+               Assert.Equal({1000, 256}, ADU.ConvertSpeedToKBs(6))
+           End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub Rules_ErrorsAreRetriedThreeTimesThenFailedAndWaitFifteenMinutes()
+        StartServer()
+        Fresh("Offline", "1")
+        Start()
+        UI(Sub()
+               Dim oRow As DataRow = RowOf(2)
+               For i As Integer = 1 To 3
+                   ADU.ChangeQueueStatus(oRow, 3)
+               Next
+               Assert.Equal(Q.Error, CType(oRow("Status"), Q))
+               Assert.Equal(1000, CInt(oRow("Rank")))
+               For Each oOther As DataRow In QueueRows()
+                   If oOther IsNot oRow Then ADU.ChangeQueueStatus(oOther, 3)
+                   oOther("DateUploaded") = DateTime.Now
+               Next
+               Assert.Null(ADU.GetNextEntryFromQueue())
+               For Each oOther As DataRow In QueueRows()
+                   oOther("DateUploaded") = DateTime.Now.AddMinutes(-16)
+               Next
+               Dim oNext As DataRow = ADU.GetNextEntryFromQueue()
+               Assert.Equal(Q.Uploading, CType(oNext("Status"), Q))
+               ADU.ChangeQueueStatus(oRow, 3)
+               Assert.Equal(Q.Failed, CType(oRow("Status"), Q))
+               Assert.Equal(2000, CInt(oRow("Rank")))
+               Assert.True(ADU.HasFileBeenSendet(CStr(oRow("MD5"))))
+           End Sub)
+    End Sub
+
 End Class
