@@ -194,7 +194,7 @@ Public Class Harness
     Private Shared Sub ChildScenario(ByVal sScenario As String)
         Dim oTimer As New Timer With {.Interval = 200}
         AddHandler oTimer.Tick, Sub()
-                                    For Each oForm As Form In System.Windows.Forms.Application.OpenForms
+                                    For Each oForm As Form In System.Windows.Forms.Application.OpenForms.Cast(Of Form).ToArray
                                         If oForm.GetType.Name = "MessageBoxForm" Then oForm.DialogResult = DialogResult.Yes
                                         If TypeOf oForm Is ReportError Then
                                             Console.WriteLine(CType(oForm, ReportError).txtError.Text)
@@ -209,7 +209,11 @@ Public Class Harness
             Case "update"
                 ADU.btnUpdateADU.PerformClick()
             Case "reset"
-                OnDialog("Configuration", Sub(f) CType(f, Configuration).btnReset.PerformClick())
+                OnDialog("Configuration", Sub(f)
+                                             Dim oConfig As Configuration = CType(f, Configuration)
+                                             oConfig.TabControl1.SelectedTab = oConfig.TabControl1.TabPages.Cast(Of TabPage).First(Function(p) p.Text = "Debug")
+                                             oConfig.btnReset.PerformClick()
+                                         End Sub)
                 ADU.btnConfiguration.PerformClick()
             Case "error"
                 Dim oThread As New Threading.Thread(Sub() Throw New InvalidOperationException("Test fault 20"))

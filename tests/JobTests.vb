@@ -81,6 +81,7 @@ Public Class JobTests
         Dim sReplay As String = Path.Combine(sWoT, "replays", "20170101_1200_test.wotreplay")
         Dim sNew As String = Path.Combine(sWoT, "replays", "20170102_1200_new.wotreplay")
         File.Copy(sReplay, sNew)
+        File.SetLastWriteTime(sNew, DateTime.Now)
         Dim bReplay() As Byte = File.ReadAllBytes(sReplay)
         Start()
         Dim sFiles() As String = Uploaded("replay")
@@ -349,9 +350,11 @@ Public Class JobTests
         Dim sLog As String = String.Empty
         For i As Integer = 1 To 600
             Threading.Thread.Sleep(100)
-            For Each sFile As String In Directory.GetFiles(Path.Combine(sDir, "home", ".config", "ActiveDossierUploader"), "*.log")
-                sLog = File.ReadAllText(sFile)
-            Next
+            If Directory.Exists(Path.Combine(sDir, "home", ".config", "ActiveDossierUploader")) Then
+                For Each sFile As String In Directory.GetFiles(Path.Combine(sDir, "home", ".config", "ActiveDossierUploader"), "*.log")
+                    sLog = File.ReadAllText(sFile)
+                Next
+            End If
             If sLog.Contains("Restoring...") AndAlso sLog.Contains(": Done") Then Exit For
         Next
         oChild.Kill()
