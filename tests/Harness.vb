@@ -8,6 +8,7 @@ Imports Active_Dossier_Uploader.My
 ''' dialogs, and runs the program as a child process for the jobs that end it.
 ''' </summary>
 Public Class Harness
+    Public Shared ReadOnly sBin As String = Path.GetDirectoryName(GetType(Harness).Assembly.Location)
     Public Shared ReadOnly sRoot As String = FindRoot()
     Public Shared ReadOnly sGame As String = Environ("APPDATA")
     Public Shared ReadOnly sWoT As String = Path.Combine(Environ("APPDATA"), "WoT")
@@ -21,7 +22,7 @@ Public Class Harness
     Private Shared oInvoker As Control
 
     Private Shared Function FindRoot() As String
-        Dim sDir As String = AppDomain.CurrentDomain.BaseDirectory
+        Dim sDir As String = sBin
         While sDir.Length > 1 AndAlso Not Directory.Exists(Path.Combine(sDir, "stubs"))
             sDir = Path.GetDirectoryName(sDir.TrimEnd("/"c))
         End While
@@ -98,7 +99,7 @@ Public Class Harness
             oListener.Stop()
             AddHandler AppDomain.CurrentDomain.ProcessExit, Sub() oServer.Kill()
         End If
-        oServer = Process.Start(New ProcessStartInfo("mono", String.Format("""{0}"" {1} ""{2}"" ""{3}"" {4}", Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "AduServer.exe"), iPort, sWww, sUploads, sToken)) With {.UseShellExecute = False, .RedirectStandardOutput = True})
+        oServer = Process.Start(New ProcessStartInfo("mono", String.Format("""{0}"" {1} ""{2}"" ""{3}"" {4}", Path.Combine(sBin, "AduServer.exe"), iPort, sWww, sUploads, sToken)) With {.UseShellExecute = False, .RedirectStandardOutput = True})
         oServer.StandardOutput.ReadLine()
         sServerToken = sToken
         Environment.SetEnvironmentVariable("http_proxy", "http://127.0.0.1:" & iPort)
@@ -226,7 +227,7 @@ Public Class Harness
     ''' holding a copy of the current settings, and the scenario named sScenario.
     ''' </summary>
     Public Shared Function Child(ByVal sScenario As String, ByVal sDir As String) As Process
-        CopyFolder(AppDomain.CurrentDomain.BaseDirectory.TrimEnd("/"c), sDir)
+        CopyFolder(sBin, sDir)
         Dim sHome As String = Path.Combine(sDir, "home")
         CopyFolder(Path.Combine(Environ("HOME"), ".mono"), Path.Combine(sHome, ".mono"))
         Dim oInfo As New ProcessStartInfo("mono", String.Format("""{0}"" {1}", Path.Combine(sDir, "ActiveDossierUploader.Tests.exe"), sScenario)) With {.UseShellExecute = False, .RedirectStandardOutput = True}

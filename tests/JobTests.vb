@@ -343,7 +343,7 @@ Public Class JobTests
         StartServer()
         Fresh()
         Dim sServed As String = Path.Combine(sWww, "download", "ActiveDossierUploader.exe")
-        Dim bOld() As Byte = File.ReadAllBytes(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "ActiveDossierUploader.Tests.exe"))
+        Dim bOld() As Byte = File.ReadAllBytes(Path.Combine(sBin, "ActiveDossierUploader.Tests.exe"))
         If File.Exists(sServed) Then File.Delete(sServed)
         Dim sDir As String = Path.Combine(sGame, "child1")
         Dim oChild As Process = Child("update", sDir)
@@ -362,7 +362,7 @@ Public Class JobTests
         Assert.Equal(bOld, File.ReadAllBytes(Path.Combine(sDir, "ActiveDossierUploader.Tests.exe")))
 
         Directory.CreateDirectory(Path.GetDirectoryName(sServed))
-        File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "ActiveDossierUploader.exe"), sServed)
+        File.Copy(Path.Combine(sBin, "ActiveDossierUploader.exe"), sServed)
         sDir = Path.Combine(sGame, "child2")
         Dim sExe As String = Path.Combine(sDir, "ActiveDossierUploader.Tests.exe")
         Assert.True(Child("update", sDir).WaitForExit(120000))
