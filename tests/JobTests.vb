@@ -18,6 +18,24 @@ Public Class JobTests
         Return Directory.GetFiles(sDir, "*.*", SearchOption.AllDirectories)
     End Function
 
+    ''' <summary>Puts the installed ATS mod in place and one ATS file with sContent.</summary>
+    Private Shared Sub ATSInstalledWithFile(ByVal sName As String, ByVal sContent As String)
+        Dim sMod As String = Path.Combine(sWoT, "res_mods", "0.9.18", "scripts", "client", "gui", "mods")
+        Directory.CreateDirectory(sMod)
+        File.WriteAllText(Path.Combine(sMod, "jalvaVex_ATS.txt"), "ATS")
+        Directory.CreateDirectory(Path.Combine(sWoT, "jalvaVex"))
+        File.WriteAllText(Path.Combine(sWoT, "jalvaVex", sName), sContent)
+    End Sub
+
+    ''' <summary>Runs the program with sScenario as a child process on fresh settings; returns its folder once it ended.</summary>
+    Private Shared Function EndedChild(ByVal sScenario As String) As String
+        StartServer()
+        Fresh()
+        Dim sDir As String = Path.Combine(sGame, "child")
+        Assert.True(Child(sScenario, sDir).WaitForExit(120000))
+        Return sDir
+    End Function
+
     Private Shared Sub SelectRow(ByVal oRow As DataRow)
         ADU.gridQueue.ClearSelection()
         For Each oGridRow As DataGridViewRow In ADU.gridQueue.Rows
@@ -95,11 +113,7 @@ Public Class JobTests
     Public Sub Job06_ATSFilesAreUploaded()
         StartServer()
         Fresh("Version_ATS", "1.2")
-        Dim sMod As String = Path.Combine(sWoT, "res_mods", "0.9.18", "scripts", "client", "gui", "mods")
-        Directory.CreateDirectory(sMod)
-        File.WriteAllText(Path.Combine(sMod, "jalvaVex_ATS.txt"), "ATS")
-        Directory.CreateDirectory(Path.Combine(sWoT, "jalvaVex"))
-        File.WriteAllText(Path.Combine(sWoT, "jalvaVex", "jalvaVex_garage.json"), "{""tanks"": []}")
+        ATSInstalledWithFile("jalvaVex_garage.json", "{""tanks"": []}")
         Start()
         Dim sFiles() As String = Uploaded("ats")
         Assert.Single(sFiles)
@@ -119,11 +133,7 @@ Public Class JobTests
             StartServer()
         End Try
         Fresh("Version_ATS", "1.2")
-        Dim sMod As String = Path.Combine(sWoT, "res_mods", "0.9.18", "scripts", "client", "gui", "mods")
-        Directory.CreateDirectory(sMod)
-        File.WriteAllText(Path.Combine(sMod, "jalvaVex_ATS.txt"), "ATS")
-        Directory.CreateDirectory(Path.Combine(sWoT, "jalvaVex"))
-        File.WriteAllText(Path.Combine(sWoT, "jalvaVex", "jalvaVex_empty.json"), "")
+        ATSInstalledWithFile("jalvaVex_empty.json", "")
         Start()
         Assert.Equal(Q.Error, CType(RowOf(4)("Status"), Q))
         Assert.Contains("Cannot upload faile, reason: Empty file", LogText())
@@ -282,11 +292,7 @@ Public Class JobTests
 
     <Fact>
     Public Sub Job17_ExitEndsTheProgram()
-        StartServer()
-        Fresh()
-        Dim sDir As String = Path.Combine(sGame, "child")
-        Dim oChild As Process = Child("exit", sDir)
-        Assert.True(oChild.WaitForExit(120000))
+        Dim sDir As String = EndedChild("exit")
         Assert.Contains("DEBUG REGULAR EXIT", File.ReadAllText(Directory.GetFiles(Path.Combine(sDir, "home", ".config", "ActiveDossierUploader"), "*.log")(0)))
     End Sub
 
@@ -318,11 +324,7 @@ Public Class JobTests
 
     <Fact>
     Public Sub Job19_ResetDeletesSettingsAndCacheAndEnds()
-        StartServer()
-        Fresh()
-        Dim sDir As String = Path.Combine(sGame, "child")
-        Dim oChild As Process = Child("reset", sDir)
-        Assert.True(oChild.WaitForExit(120000))
+        Dim sDir As String = EndedChild("reset")
         Assert.False(Directory.Exists(Path.Combine(sDir, "home", ".mono", "registry", "CurrentUser", "software", "activedossieruploader")))
         Assert.False(Directory.Exists(Path.Combine(sDir, "home", ".config", "ActiveDossierUploader")))
     End Sub
@@ -382,22 +384,13 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub Rules_DossierNamesDecodeWithDatePrefixAndFailSafely()
+    Public Sub Rules_DossierNamesDecodeAndLoginsMapToTheirMasterExceptKoreaAndChina()
         StartServer()
         Fresh()
         Start()
         UI(Sub()
                Assert.Equal({"login-master.worldoftanks.eu:20016", "TestPlayer"}, ADU.GetNameFromDossier("20170101_1200_" & sDossier, False, True))
                Assert.Equal({"?", "?"}, ADU.GetNameFromDossier("not-base32!.dat", False, True))
-           End Sub)
-    End Sub
-
-    <Fact>
-    Public Sub Rules_FilterLoginsMapsHostsToTheirMasterExceptKoreaAndChina()
-        StartServer()
-        Fresh()
-        Start()
-        UI(Sub()
                Dim sPeriphery As String = Base32.ToBase32String(Text.Encoding.UTF8.GetBytes("login.p2.worldoftanks.eu:20016;TestPlayer"), True) & ".dat"
                Assert.Equal(sDossier, ADU.FilterLogins(sPeriphery))
                Assert.True(ADU.lblRedirect.Visible)
