@@ -141,9 +141,9 @@ Partial Public Class ActiveDossierUploader
         ChangeServerStatus(0, True)
         Text = String.Format("Active Dossier Uploader v{0}", System.Reflection.Assembly.GetExecutingAssembly().GetName().Version.ToString)
         ' The form stays hidden and transparent until MyBase_Shown decides between tray and
-        ' window.
+        ' window; hidden, it is not in the taskbar. Setting ShowInTaskbar here would make Mono
+        ' recreate the window handle and leave the first window on screen.
         Me.Visible = False
-        ShowInTaskbar = False
         Opacity = 0
         ListBox1.DrawMode = DrawMode.OwnerDrawFixed
         ListBox1.Items.Clear()

@@ -273,6 +273,10 @@ Public Class JobTests
     Public Sub Job16_17_TrayHidesAndOpensTheWindowClosingMovesToTray()
         StartServer()
         Fresh("EnableExitMoveToBackground", "1")
+        ' Under Mono each new handle of the form is a new top-level window, and one made while the
+        ' form is first shown leaves the old window on screen: the form keeps its first handle.
+        Dim iHandles As Integer = 0
+        UI(Sub() AddHandler ADU.HandleCreated, Sub() iHandles += 1)
         Start()
         UI(Sub()
                ADU.btnMoveToBackground.PerformClick()
@@ -284,6 +288,7 @@ Public Class JobTests
                             oMenu.Items.OfType(Of ToolStripMenuItem).Select(Function(i) i.Text).ToArray)
                oMenu.Items(0).PerformClick()
                Assert.True(ADU.Visible)
+               Assert.Equal(1, iHandles)
                ADU.Close()
                Assert.False(ADU.Visible)
                Assert.False(ADU.IsDisposed)
