@@ -26,7 +26,6 @@ Partial Public Class ActiveDossierUploader
     Dim bConfirmedExit As Boolean = False
     Private oContextMenue As New ContextMenuStrip
     Private bFill As Boolean = False
-    Private bLoaded As Boolean = False
 
     Private components As System.ComponentModel.IContainer
     Friend WithEvents btnCopyLog As System.Windows.Forms.Button
@@ -117,9 +116,6 @@ Partial Public Class ActiveDossierUploader
     End Sub
 
     Public Sub MyBase_Load() Handles MyBase.Load
-        ' Mono raises Load again each time it recreates the window handle; the form is set up once.
-        If bLoaded Then Exit Sub
-        bLoaded = True
         ' Registered first so that exceptions from the rest of startup also reach
         ' ExceptionHandler.
         AddHandler AppDomain.CurrentDomain.UnhandledException, AddressOf ExceptionHandler
