@@ -107,6 +107,7 @@ Public Class ADUWebClient : Inherits WebClient
 	Public Function UploadThrottledFile(ByVal oRow As DataRow) As String()
 
 		ActiveDossierUploader.bCancel = False
+		_Cancel = False
 		Dim iHttpStatusCode As Integer = 0
 		Dim iHttpStatusCodeStr As Integer = 0, oSW As New Stopwatch
 		'''Set .Net Options to upload PUT Methode 
@@ -160,7 +161,7 @@ Public Class ADUWebClient : Inherits WebClient
 		End Try
 
 		Dim bBuffer(aiSpeed(1) - 1) As Byte
-		Dim lngTotalFileSize As Integer = 0
+		Dim lngTotalFileSize As Long = 0
 		Dim lngSpeed As Integer = aiSpeed(0)
 
 		''' Start Stopwatch to calculate current speed. 

@@ -487,12 +487,11 @@ Partial Public Class ActiveDossierUploader
             End If
         End If
 
-        ' The count shown sums only dossier, battle-result and replay items, while HasItemsInQueue
-        ' is called without a type.
         If (HasItemsInQueue()) Then
             If (MsgBox(String.Format("There are {0} files remaining for upload", GetTypeItemCountFromnQueue(iQueueTypes.Dossier) + _
                                                                                  GetTypeItemCountFromnQueue(iQueueTypes.BattleResult) + _
-                                                                                 GetTypeItemCountFromnQueue(iQueueTypes.Replay) _
+                                                                                 GetTypeItemCountFromnQueue(iQueueTypes.Replay) + _
+                                                                                 GetTypeItemCountFromnQueue(iQueueTypes.ATS) _
                                      ) & vbCrLf & vbCrLf & _
                               "Do you want to upload the remaining files?" & vbCrLf, vbQuestion + vbYesNo, Me.Text) = vbYes) Then
                 bConfirmedExit = True

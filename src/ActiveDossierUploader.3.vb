@@ -35,7 +35,7 @@ Partial Public Class ActiveDossierUploader
             UploadFromQueue()
         End If
 
-        If bOverride = True And (iOnline = 1 Or 3) Then
+        If bOverride = True And iOnline = 3 Then
             UploadFromQueue()
         End If
         bFill = False

@@ -41,7 +41,7 @@ Partial Public Class ActiveDossierUploader
 
                         If Not HasFileBeenSendet(md5Name) Then
                             Try
-                                Dim TextData As String = New System.IO.StreamReader(fil.FullName, System.Text.Encoding.Default).ReadToEnd()
+                                Dim TextData As String = System.IO.File.ReadAllText(fil.FullName, System.Text.Encoding.Default)
                                 Dim md5Contents As String = md5(TextData).ToUpper()
                                 If HasFileBeenSendet(md5Contents) Then Continue For
 

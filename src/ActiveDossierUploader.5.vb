@@ -436,8 +436,8 @@ Partial Public Class ActiveDossierUploader
     Public Function GetShortDossierName(ByVal sDossier As String) As String
         sDossier = sDossier.Trim()
 
-        If sDossier.Length > 90 Then
-            ' Names over 90 characters become the first 10, "..." and the last 90, so a
+        If sDossier.Length > 103 Then
+            ' Names over 103 characters become the first 10, "..." and the last 90, so a
             ' 120-character name comes back as 103 characters.
             sDossier = String.Format("{0}...{1}", sDossier.Substring(0, 10), sDossier.Substring(sDossier.Length - 90))
         End If
@@ -613,10 +613,9 @@ Partial Public Class ActiveDossierUploader
         If ofD.ShowDialog() <> DialogResult.OK Then Exit Sub
 
         For Each sFile In ofD.FileNames
-            ' Exit For stops at the first missing file or "temp.wotreplay", so the rest of the
-            ' selection is not queued.
-            If Not File.Exists(sFile) Then Exit For
-            If sFile.Contains("temp.wotreplay") Then Exit For
+            ' A missing file or "temp.wotreplay" is skipped, and the rest of the selection is queued.
+            If Not File.Exists(sFile) Then Continue For
+            If sFile.Contains("temp.wotreplay") Then Continue For
 
             AddToQueue(3, sFile, True)
         Next
@@ -678,6 +677,7 @@ Partial Public Class ActiveDossierUploader
             Dim oKS As RegistryKey = Registry.CurrentUser.OpenSubKey("Software\ActiveDossierUploader", False)
             iReplay = oKS.GetValue("EnableReplays", -1)
             iReplayBattleResult = oKS.GetValue("EnableBattleResults", -1)
+            oKS.Close()
         Catch ex As Exception
             iReplay = -1
             iReplayBattleResult = -1

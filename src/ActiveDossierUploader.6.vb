@@ -88,8 +88,10 @@ Partial Public Class ActiveDossierUploader
             StopTimerADU()
             If Not oFileInfo.Exists Then
                 ChangeServerStatus(0, False)
-                ChangeQueueStatus(oFileInfo.FullName, iQueueStatus.NotFound)
+                ChangeQueueStatus(oNextEntry, iQueueStatus.NotFound, 0)
                 AddToLog("File does not exists, removing from queue.", False)
+                ResetTimerADU()
+                Exit Sub
             End If
             oFileLast = oFileInfo.FullName
 

@@ -7,7 +7,7 @@ Partial Public Class ActiveDossierUploader
 	''' the folder dialog; bReset skips the registry and always shows the dialog.
 	''' </summary>
 	Public Function GetWoTRoot(Optional bReset As Boolean = False) As String
-		If sWoTRoot.Trim.Length > 0 Then Return sWoTRoot
+		If Not bReset AndAlso sWoTRoot.Trim.Length > 0 Then Return sWoTRoot
 
 		Dim sDefault As String = "C:\Games\World_of_Tanks"
 		Dim sCurrentSet As String = cRegistry.MyITGet("WoTRoot").Trim
@@ -27,12 +27,14 @@ Partial Public Class ActiveDossierUploader
 		' On cancel or a wrong folder, the default path is written to the registry.
 		If Not objFolderBrowser.ShowDialog() = System.Windows.Forms.DialogResult.OK Then
 			Call cRegistry.MyITSet("WoTRoot", sDefault)
+			objFolderBrowser.Dispose()
 			Return sDefault
 		End If
 
 		If Not HasWorldOfTanksEXE(objFolderBrowser.SelectedPath) Then
 			MsgBox(String.Format("Cannot Find WorldOfTanks.exe!"), MsgBoxStyle.Critical, "WorldOfTanks.exe")
 			Call cRegistry.MyITSet("WoTRoot", sDefault)
+			objFolderBrowser.Dispose()
 			Return sDefault
 		Else
 			Call cRegistry.MyITSet("WoTRoot", objFolderBrowser.SelectedPath)

@@ -366,7 +366,7 @@ Partial Public Class ActiveDossierUploader
     End Sub
 
     Private Sub ToolTip_Popup(ByVal sender As Object, ByVal e As PopupEventArgs) Handles ToolTip1.Popup
-        lblBattleResults.Text = CType(sender, ToolTip).GetToolTip(e.AssociatedControl)
+        ToolStripStatusLabel1.Text = CType(sender, ToolTip).GetToolTip(e.AssociatedControl)
     End Sub
 
     Public Sub NothingToDo()

@@ -7,7 +7,7 @@ Public Class Configuration
     Dim oTableBattleResult As New DataTable()
     ''' <summary>
     ''' Field initializers run once, when the form is constructed. After that, these flags change
-    ''' only through the install and uninstall buttons.
+    ''' only through the install and uninstall buttons and the choice of the WoT root.
     ''' </summary>
     Dim bATSStatus As Boolean = ModInstaller.GI.GetModStatus("ATS")
     Dim bBRRStatus As Boolean = ModInstaller.GI.GetModStatus("BRR")
@@ -311,6 +311,7 @@ Public Class Configuration
     Private Sub GridDossier_Click(sender As Object, e As EventArgs) Handles GridDossier.Click
         ' Assumes one full row is selected. It copies that row's user and realm into the override
         ' boxes, which btnClose saves.
+        If GridDossier.SelectedCells.Count = 0 Then Exit Sub
         txtUsername.Text = GridDossier.SelectedCells(2).Value.ToString()
         txtRealm.Text = GridDossier.SelectedCells(4).Value.ToString()
     End Sub
@@ -360,6 +361,7 @@ Public Class Configuration
             lblDirectory.Enabled = True
             rdBattleResultDisable.Checked = False
             rdBattleResultEnable.Checked = False
+            chkWoTReplaysOrg.Enabled = True
             chkLaunchQuickSummary.Enabled = True
         End If
 
@@ -464,8 +466,8 @@ Public Class Configuration
         If fbdSelectReplayDirectory.ShowDialog() = Windows.Forms.DialogResult.OK Then
             txtReplayDirectory.Text = fbdSelectReplayDirectory.SelectedPath
             cRegistry.MyITSet("ReplayDirectory", fbdSelectReplayDirectory.SelectedPath)
-            fbdSelectReplayDirectory.Dispose()
         End If
+        fbdSelectReplayDirectory.Dispose()
     End Sub
 
     Private Sub chkDossier_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
@@ -484,8 +486,8 @@ Public Class Configuration
         If fbdSelectDirectory.ShowDialog() = Windows.Forms.DialogResult.OK Then
             lblBackupDir.Text = fbdSelectDirectory.SelectedPath
             cRegistry.MyITSet("BackupDirectory", fbdSelectDirectory.SelectedPath)
-            fbdSelectDirectory.Dispose()
         End If
+        fbdSelectDirectory.Dispose()
     End Sub
 
     Private Sub chkBackup_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
@@ -591,8 +593,8 @@ Public Class Configuration
     End Sub
 
     Sub PrintATSStatus()
-        ' The status comes from the cached flag, which is reread only by the install buttons.
-        ' Changing the WoT root does not update this label.
+        ' The status comes from the cached flag, which is reread by the install buttons and when
+        ' the WoT root is changed.
         lblATSStatus.Text = String.Format("Status: {0}", IIf(bATSStatus = True, "Installed", "NOT Installed"))
         If bATSStatus = True Then
             btnInstallATS.Text = "Uninstall ATS"
@@ -721,8 +723,10 @@ Public Class Configuration
         ActiveDossierUploader.sAskedForWoTRoot = False
         ActiveDossierUploader.sWoTRoot = ActiveDossierUploader.GetWoTRoot(True)
         lblWoTRoot.Text = ActiveDossierUploader.sWoTRoot
-        ActiveDossierUploader.HasATSEnabled()
-        ActiveDossierUploader.HasBRREnabled()
+        bATSStatus = ActiveDossierUploader.HasATSEnabled()
+        bBRRStatus = ActiveDossierUploader.HasBRREnabled()
+        PrintATSStatus()
+        PrintBRRStatus()
     End Sub
 
     Private Sub btnOpenBR_Click(sender As Object, e As EventArgs) Handles btnOpenBR.Click
@@ -782,8 +786,8 @@ Public Class Configuration
         If fbdSelectWoWSReplayDirectory.ShowDialog() = Windows.Forms.DialogResult.OK Then
             lblWoWSUploadDirectory.Text = fbdSelectWoWSReplayDirectory.SelectedPath
             cRegistry.MyITSet("WoWSReplayDirectory", fbdSelectWoWSReplayDirectory.SelectedPath)
-            fbdSelectWoWSReplayDirectory.Dispose()
         End If
+        fbdSelectWoWSReplayDirectory.Dispose()
     End Sub
 
     Public Function GetWoWSReplayDirectory() As String

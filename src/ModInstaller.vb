@@ -323,6 +323,8 @@ Public Class ModInstaller
         Catch ex As Exception
             ActiveDossierUploader.AddToLog("Error: " & ex.Message.ToString, False)
             Return False
+        Finally
+            clsDL.Dispose()
         End Try
 
         If System.IO.File.Exists(sTarget) Then

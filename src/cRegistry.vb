@@ -57,6 +57,7 @@ Public Class cRegistry
 
         End Try
         ' cleanup 
+        If Not k Is Nothing Then k.Close()
         k = Nothing
         p = Nothing
     End Sub
@@ -68,7 +69,9 @@ Public Class cRegistry
         Dim s As String = String.Empty
         Try
             ' read the registry value 
-            s = CStr(Registry.CurrentUser.OpenSubKey(ThisKey, False).GetValue(ThisValue, "0"))
+            Using oKey As RegistryKey = Registry.CurrentUser.OpenSubKey(ThisKey, False)
+                s = CStr(oKey.GetValue(ThisValue, "0"))
+            End Using
         Catch ex As Exception
             s = "0"
         End Try

@@ -150,6 +150,13 @@ Public Class JobTests
         Assert.Single(Uploaded("dossier"))
         Assert.Single(Uploaded("battleresult"))
         Assert.Empty(OfflineFiles())
+        ' A queued file that is gone by then is marked NotFound and not uploaded.
+        Fresh("Offline", "1")
+        Start()
+        File.Delete(CStr(RowOf(2)("File")))
+        UI(Sub() ADU.btnOffline.PerformClick())
+        Assert.Equal(Q.NotFound, CType(RowOf(2)("Status"), Q))
+        Assert.Empty(Uploaded("battleresult"))
     End Sub
 
     <Fact>
@@ -306,17 +313,31 @@ Public Class JobTests
         StartServer()
         Fresh()
         Start()
+        Dim oClickError As Exception = Nothing
+        Dim bReplaysOrg As Boolean = False
         UI(Sub()
                OnDialog("Configuration", Sub(f)
                                             Dim oConfig As Configuration = CType(f, Configuration)
                                             Assert.Equal(1, oConfig.GridDossier.SelectedRows.Count)
+                                            ' A click on the grid with no account selected, as when none matched.
+                                            oConfig.GridDossier.ClearSelection()
+                                            Try
+                                                GetType(DataGridView).GetMethod("OnClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(oConfig.GridDossier, {EventArgs.Empty})
+                                            Catch ex As Exception
+                                                oClickError = ex
+                                            End Try
+                                            oConfig.GridDossier.Rows(0).Selected = True
                                             oConfig.txtToken.Text = "my-token"
+                                            oConfig.rdBattleResultDisable.Checked = True
                                             oConfig.rdBattleResultReplaysEnable.Checked = True
+                                            bReplaysOrg = oConfig.chkWoTReplaysOrg.Enabled
                                             oConfig.oThrottleSpeed.Value = 3
                                             oConfig.oPollingInterval.Value = 4
                                             oConfig.btnClose.PerformClick()
                                         End Sub)
                ADU.btnConfiguration.PerformClick()
+               Assert.Null(oClickError)
+               Assert.True(bReplaysOrg)
                Assert.Equal("my-token", cRegistry.MyITGet("Token"))
                Assert.True(ADU.HasReplaysEnabled())
                Assert.Equal(3, ADU.GetThrottleSpeed())
