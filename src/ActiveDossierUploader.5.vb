@@ -613,7 +613,8 @@ Partial Public Class ActiveDossierUploader
         If ofD.ShowDialog() <> DialogResult.OK Then Exit Sub
 
         For Each sFile In ofD.FileNames
-            ' A missing file or "temp.wotreplay" is skipped, and the rest of the selection is queued.
+            ' A missing file or "temp.wotreplay" is skipped, and the rest of the selection is
+            ' queued.
             If Not File.Exists(sFile) Then Continue For
             If sFile.Contains("temp.wotreplay") Then Continue For
 
