@@ -489,8 +489,8 @@ Partial Public Class ActiveDossierUploader
             oDic.Add(oItem.Key, oItem.Value)
         Next
 
-        ' The dictionary value is the queue type passed to AddToQueue: 3 for WoT replays, 5 for
-        ' WoWS replays.
+        ' The dictionary value is the queue type passed to AddToQueue: Replay for WoT replays,
+        ' ReplayWoWS for WoWS replays.
         For Each oItem As KeyValuePair(Of String, Integer) In oDic
             If Not Directory.Exists(oItem.Key) Then
                 AddToLog("Error: Cannot find Replay Folder: " & oItem.Key, False)
@@ -540,7 +540,7 @@ Partial Public Class ActiveDossierUploader
                 If HasFileBeenSendet(sFilemd5) Then Continue For
 
                 If IsValidReplay(fFile, False) = True Then
-                    AddToQueue(3, fFile.FullName, False)
+                    AddToQueue(iQueueTypes.Replay, fFile.FullName, False)
                 Else
                     DeleteFile(fFile.FullName)
                 End If
@@ -556,7 +556,7 @@ Partial Public Class ActiveDossierUploader
                 If HasFileBeenSendet(sFilemd5) Then Continue For
 
                 If IsValidReplay(fFile, False) = True Then
-                    AddToQueue(5, fFile.FullName, False)
+                    AddToQueue(iQueueTypes.ReplayWoWS, fFile.FullName, False)
                 Else
                     DeleteFile(fFile.FullName)
                 End If
@@ -618,10 +618,10 @@ Partial Public Class ActiveDossierUploader
             If Not File.Exists(sFile) Then Continue For
             If sFile.Contains("temp.wotreplay") Then Continue For
 
-            AddToQueue(3, sFile, True)
+            AddToQueue(iQueueTypes.Replay, sFile, True)
         Next
 
-        FillAndUploadQueues(5, False, False)
+        FillAndUploadQueues(iSources.ReplayManually, False, False)
     End Sub
 
     Public Function GetReplaysFolder() As Dictionary(Of String, Integer)
@@ -646,7 +646,7 @@ Partial Public Class ActiveDossierUploader
             Return oDic
         End If
 
-        oDic.Add(sSend, 3)
+        oDic.Add(sSend, iQueueTypes.Replay)
 
         Return oDic
     End Function
@@ -665,7 +665,7 @@ Partial Public Class ActiveDossierUploader
             Return oDic
         End If
 
-        oDic.Add(sSend, 5)
+        oDic.Add(sSend, iQueueTypes.ReplayWoWS)
 
         Return oDic
     End Function

@@ -45,7 +45,7 @@ Partial Public Class ActiveDossierUploader
                                 Dim md5Contents As String = md5(TextData).ToUpper()
                                 If HasFileBeenSendet(md5Contents) Then Continue For
 
-                                AddToQueue(4, fil.FullName, False)
+                                AddToQueue(iQueueTypes.ATS, fil.FullName, False)
                                 AddToCache(md5Contents)
                             Catch ex As Exception
                             End Try
@@ -99,9 +99,9 @@ Partial Public Class ActiveDossierUploader
 
 #Region "Installer Methods"
     Public Sub ReplaceADU()
-        If HasItemsInQueue(1) Then
+        If HasItemsInQueue(iQueueStatus.Uploading) Then
             AddToLog("Notice: Waiting for uploads to finish.", False)
-            Do While HasItemsInQueue(1)
+            Do While HasItemsInQueue(iQueueStatus.Uploading)
                 ADUSleep(4999)
             Loop
         End If

@@ -31,11 +31,11 @@ Partial Public Class ActiveDossierUploader
         End If
 
 
-        If iOnline = 1 Then
+        If iOnline = iServerStatus.Online Then
             UploadFromQueue()
         End If
 
-        If bOverride = True And iOnline = 3 Then
+        If bOverride = True And iOnline = iServerStatus.OfflineByUser Then
             UploadFromQueue()
         End If
         bFill = False

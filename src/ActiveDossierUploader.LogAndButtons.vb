@@ -323,19 +323,19 @@ Partial Public Class ActiveDossierUploader
         ' b records that the user had gone offline, so both branches below restore offline after
         ' the attempt.
         Dim b As Boolean = False
-        If (iOnline = 3) Then
+        If (iOnline = iServerStatus.OfflineByUser) Then
             AddToLog("Temporary leaving Offline by User", False)
             b = True
         End If
-        FillAndUploadQueues(8, False, False)
+        FillAndUploadQueues(iSources.Manually, False, False)
         CheckServerStatus()
-        If (Not iOnline = 1) Then
-            If (iOnline = 3) Then
+        If (Not iOnline = iServerStatus.Online) Then
+            If (iOnline = iServerStatus.OfflineByUser) Then
                 ChangeServerStatus(iServerStatus.Online, True)
             End If
         End If
         ADUSleep(1000)
-        If (Not iOnline = 1) Then
+        If (Not iOnline = iServerStatus.Online) Then
             AddToLog("Manually uploading not possibile, Server is offline.", False)
             btnUploadManually.Enabled = True
             If (b) Then
@@ -383,7 +383,7 @@ Partial Public Class ActiveDossierUploader
         oTableQueue.Rows.Clear()
         ChangeDossier(oMF_FileDossier().FullName, True)
 
-        FillAndUploadQueues(6, False, False)
+        FillAndUploadQueues(iSources.Configuration, False, False)
 
         AskForMods()
 
@@ -398,7 +398,7 @@ Partial Public Class ActiveDossierUploader
     End Sub
 
     Public Sub AskForMods()
-        If (iOnline = 1) Then
+        If (iOnline = iServerStatus.Online) Then
             'ATS
             If (MyITGetNotZero("Reminder_ATS").Trim.Length = 0) Then
                 If (Not HasATSEnabled()) Then
@@ -823,7 +823,7 @@ Partial Public Class ActiveDossierUploader
             End If
         End If
         ' Queues are filled in every case, whichever way the toggle went.
-        FillAndUploadQueues(8, False, False)
+        FillAndUploadQueues(iSources.Manually, False, False)
     End Sub
 
     Public Sub FillQueues()

@@ -395,10 +395,10 @@ Partial Public Class ActiveDossierUploader
         oRow.AcceptChanges()
         BackupFile(objFileInfo.FullName, iType)
         lblMonitoring.Text = "Monitoring"
-        ' Offline mode (iOnline 0 or 3) and every battle result take this path: the file is copied
+        ' Offline mode (either offline state) and every battle result take this path: the file is copied
         ' into OfflineBackup and the cache is rescanned, so the row that gets uploaded points at
         ' the backup copy.
-        If (Me.iOnline = 0 Or Me.iOnline = 3 Or iType = iQueueTypes.BattleResult) Then
+        If (Me.iOnline = iServerStatus.Offline Or Me.iOnline = iServerStatus.OfflineByUser Or iType = iQueueTypes.BattleResult) Then
             BackupOfflineFile(objFileInfo.FullName, iType)
             If Not sFile.Replace("/", "\").Contains("\OfflineBackup\") Then
                 ' The row for the live-folder file is dropped so that only the OfflineBackup copy
@@ -484,18 +484,18 @@ Partial Public Class ActiveDossierUploader
             Dim sMD5 As String = oRow.Item("MD5").ToString
 
             ' ErrorCount is raised before the limit test. Starting from 0, errors 1 to 3 are
-            ' retried at rank 1000, and the 4th gives 4 > 3 and switches to status 4 at rank 2000,
+            ' retried at rank 1000, and the 4th gives 4 > 3 and switches to Failed at rank 2000,
             ' behind everything else.
-            If iNewStatus = 3 Then
+            If iNewStatus = iQueueStatus.Error Then
                 'Increase Errorcount
                 IncreaseErrorCountInQueue(oRow)
                 oRow.Item("Rank") = 1000
                 If CInt(oRow.Item("ErrorCount")) > iMaxErrorCount Then
-                    iNewStatus = 4
+                    iNewStatus = iQueueStatus.Failed
                     oRow.Item("Rank") = 2000
                     AddToLog("File marked as failed.", True)
                     ' Delete failed dossiers
-                    If CInt(oRow.Item("Type")) = 1 Or CInt(oRow.Item("Type")) = 4 Then
+                    If CInt(oRow.Item("Type")) = iQueueTypes.Dossier Or CInt(oRow.Item("Type")) = iQueueTypes.ATS Then
                         DeleteFile(oRow.Item("File").ToString)
                     End If
 
@@ -506,17 +506,17 @@ Partial Public Class ActiveDossierUploader
 
             'if File has x Errors mark as obsolete and add to MD5 Cache
 
-            If iNewStatus = 4 Or iNewStatus = 2 Then
+            If iNewStatus = iQueueStatus.Failed Or iNewStatus = iQueueStatus.Uploaded Then
                 AddToCache(sMD5)
             End If
-            If iNewStatus = 2 Then
+            If iNewStatus = iQueueStatus.Uploaded Then
                 'find out if Path contains \offlinebackup\ and delte file depending on type.
                 If oRow.Item("File").ToString.Replace("/", "\").Contains("\OfflineBackup\") Then
                     DeleteFile(oRow.Item("File").ToString)
                 End If
 
                 ' Verifiy if user wants to delete Replays:
-                If CInt(oRow.Item("Type")) = 3 Then
+                If CInt(oRow.Item("Type")) = iQueueTypes.Replay Then
                     If CType(cRegistry.MyITGet("DeleteReplays"), Boolean) Then
                         DeleteFile(oRow.Item("File").ToString)
                     End If

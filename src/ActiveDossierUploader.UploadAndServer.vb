@@ -47,9 +47,9 @@ Partial Public Class ActiveDossierUploader
                 Exit Sub
             End If
 
-            ' State 2 (checking) is not treated as offline here, so an upload may start during a
+            ' The Checking state is not treated as offline here, so an upload may start during a
             ' check.
-            If iOnline = 0 Or iOnline = 3 Then
+            If iOnline = iServerStatus.Offline Or iOnline = iServerStatus.OfflineByUser Then
                 AddToLog("Nothing to do, OFFLINE", True)
                 Exit Sub
             End If
@@ -87,7 +87,7 @@ Partial Public Class ActiveDossierUploader
 
             StopTimerADU()
             If Not oFileInfo.Exists Then
-                ChangeServerStatus(0, False)
+                ChangeServerStatus(iServerStatus.Offline, False)
                 ChangeQueueStatus(oNextEntry, iQueueStatus.NotFound, 0)
                 AddToLog("File does not exists, removing from queue.", False)
                 ResetTimerADU()
@@ -237,7 +237,7 @@ Partial Public Class ActiveDossierUploader
                     iErrors = 0
                     btnUploadManually.Enabled = True
                     ChangeStatus(iStates.Errors)
-                    FillAndUploadQueues(11, True, False)
+                    FillAndUploadQueues(iSources.UploadQueue, True, False)
                     Exit Sub
                 End Try
 
@@ -280,12 +280,12 @@ Partial Public Class ActiveDossierUploader
                     Case -1, 1
                         AddToLog(String.Format("Server is busy, adding file to offline cache for later upload."), False)
                         BackupOfflineFile(oUploadingRow("File"), oUploadingRow("Type"))
-                        ChangeServerStatus(0, False)
+                        ChangeServerStatus(iServerStatus.Offline, False)
                         bRetry = False
                         btnVisit.Focus()
                         iErrors = 0
                         btnUploadManually.Enabled = True
-                        FillAndUploadQueues(11, False, False)
+                        FillAndUploadQueues(iSources.UploadQueue, False, False)
                         Exit Sub
                     Case 3
                         AddToLog("Error: Dossier from unknown Server", False)
@@ -296,7 +296,7 @@ Partial Public Class ActiveDossierUploader
                         iErrors = 0
                         btnUploadManually.Enabled = True
                         ChangeStatus(iStates.Errors)
-                        FillAndUploadQueues(11, True, False)
+                        FillAndUploadQueues(iSources.UploadQueue, True, False)
                         Exit Sub
                     Case 5
                         AddToLog("Error: Bad Token. Verify you are using the token you got from jalvaVex by visiting http://www.tokens.example/token.php", False)
@@ -307,7 +307,7 @@ Partial Public Class ActiveDossierUploader
                         iErrors = 0
                         btnUploadManually.Enabled = True
                         ChangeStatus(iStates.Errors)
-                        FillAndUploadQueues(11, True, False)
+                        FillAndUploadQueues(iSources.UploadQueue, True, False)
                         Exit Sub
                     Case 6
                         Dim iFileStatus As Integer = -1
@@ -342,7 +342,7 @@ Partial Public Class ActiveDossierUploader
                         iErrors = 0
                         btnUploadManually.Enabled = True
                         ChangeStatus(iStates.Errors)
-                        FillAndUploadQueues(11, True, False)
+                        FillAndUploadQueues(iSources.UploadQueue, True, False)
                         Exit Sub
                     Case Else
                 End Select
@@ -360,7 +360,7 @@ Partial Public Class ActiveDossierUploader
         ' CheckServerStatus reuse the current state for the next four minutes.
         btnUploadManually.Enabled = True
         oLastCheck = DateTime.Now
-        FillAndUploadQueues(11, False, False)
+        FillAndUploadQueues(iSources.UploadQueue, False, False)
         System.GC.Collect()
     End Sub
 
@@ -532,48 +532,48 @@ Partial Public Class ActiveDossierUploader
     Public Sub ChangeServerStatus(iStatus As Integer, bSilent As Boolean)
         AddToLog("DEBUG CHANGE SERVER STATUS TO " + System.Enum.GetName(GetType(iServerStatus), iStatus), True)
         Select Case iStatus
-            Case 0
+            Case iServerStatus.Offline
                 If Not bSilent Then
                     AddToLog(String.Format("Offline: ADU is now working in offline mode. (Reason: {0})", sLastOfflineMessage), False)
                 End If
-                iOnlinePrev = 1
+                iOnlinePrev = iServerStatus.Online
                 Application.DoEvents()
                 btnOffline.Text = "Go Online"
                 btnOffline.Image = My.Resources.nav_plain_green_32
                 btnOffline.Enabled = True
                 lblServerStatus.Image = My.Resources.nav_plain_red_16
                 lblServerStatus.Text = "OFFLINE"
-                iOnline = 0
+                iOnline = iServerStatus.Offline
                 btnConfiguration.Enabled = True
                 btnUploadManually.Enabled = True
-            Case 1
+            Case iServerStatus.Online
                 If Not bSilent Then
                     AddToLog("Online: ADU is now working online.", False)
                 End If
-                iOnlinePrev = 0
+                iOnlinePrev = iServerStatus.Offline
                 ' FillAndUploadQueues runs while iOnline still holds the previous state, before
                 ' the assignment below.
-                FillAndUploadQueues(9, False, False)
+                FillAndUploadQueues(iSources.ServerCheck, False, False)
                 btnOffline.Text = "Go Offline"
                 btnOffline.Image = My.Resources.nav_plain_red_32
                 btnOffline.Enabled = True
                 lblServerStatus.Image = My.Resources.nav_plain_green_16
                 lblServerStatus.Text = "ONLINE"
-                iOnline = 1
+                iOnline = iServerStatus.Online
                 btnConfiguration.Enabled = True
                 btnUploadManually.Enabled = True
-            Case 2
+            Case iServerStatus.Checking
                 lblServerStatus.Image = My.Resources.nav_plain_yellow_16
                 lblServerStatus.Text = "Checking...."
-                iOnline = 2
+                iOnline = iServerStatus.Checking
                 btnOffline.Text = "Checking..."
                 btnOffline.Image = My.Resources.nav_plain_yellow_32
                 btnOffline.Enabled = False
                 btnConfiguration.Enabled = False
                 btnUploadManually.Enabled = False
-            Case 3
+            Case iServerStatus.OfflineByUser
                 ' The message is suppressed when iOnlinePrev already holds the user-offline state.
-                If iOnlinePrev <> 3 AndAlso Not bSilent Then
+                If iOnlinePrev <> iServerStatus.OfflineByUser AndAlso Not bSilent Then
                     AddToLog("Offline: ADU is now working in offline mode set by user.", False)
                 End If
                 btnOffline.Text = "Go Online"
@@ -581,7 +581,7 @@ Partial Public Class ActiveDossierUploader
                 btnOffline.Enabled = True
                 lblServerStatus.Image = My.Resources.nav_plain_red_16
                 lblServerStatus.Text = "OFFLINE (by User)"
-                iOnline = 3
+                iOnline = iServerStatus.OfflineByUser
                 btnConfiguration.Enabled = True
                 btnUploadManually.Enabled = True
         End Select
@@ -622,14 +622,14 @@ Partial Public Class ActiveDossierUploader
 
         If iResponseStatus = 0 Then
             sLastOfflineMessage = String.Empty
-            ChangeServerStatus(1, False)
+            ChangeServerStatus(iServerStatus.Online, False)
         Else
             Try
                 sLastOfflineMessage = xmlDoc.SelectSingleNode("response/message").InnerText
             Catch ex As Exception
 
             End Try
-            ChangeServerStatus(0, False)
+            ChangeServerStatus(iServerStatus.Offline, False)
             If sXmlError.Trim.Length > 0 Then
                 AddToLog("Error: " + sResult + " " + sXmlError + " " + sLastOfflineMessage, True)
             End If
@@ -647,13 +647,13 @@ Partial Public Class ActiveDossierUploader
     End Sub
 
     ''' <summary>
-    ''' Returns False without a request while offline (0 or 3). Any network, parse or status failure
+    ''' Returns False without a request while offline (either offline state). Any network, parse or status failure
     ''' also yields False.
     ''' </summary>
     Public Function isServerOnline() As Boolean
-        If iOnline = 0 Then
+        If iOnline = iServerStatus.Offline Then
             Return False
-        ElseIf iOnline = 3 Then
+        ElseIf iOnline = iServerStatus.OfflineByUser Then
             Return False
         Else
             oWebClientCHECK = New ADUWebClient()
@@ -691,20 +691,20 @@ Partial Public Class ActiveDossierUploader
     End Function
 
     Public Function CheckServerStatus() As Boolean
-        If iOnline = 3 Then
+        If iOnline = iServerStatus.OfflineByUser Then
             Return False
-        ElseIf iOnline = 1 Then
+        ElseIf iOnline = iServerStatus.Online Then
             ' Online needs no request, and the five-minute retry timer is stopped.
             If oTimer IsNot Nothing Then oTimer.Stop()
             Return True
         Else
             ' A check within the last four minutes is not repeated and the cached state answers
-            ' instead. State 2 counts as online.
+            ' instead. Checking counts as online.
             If oLastCheck > DateTime.Now.AddMinutes(-4) Then
-                Return iOnline <> 0
+                Return iOnline <> iServerStatus.Offline
             Else
                 iOnlinePrev = iOnline
-                ChangeServerStatus(2, False)
+                ChangeServerStatus(iServerStatus.Checking, False)
                 If oTimer IsNot Nothing Then oTimer.Stop()
 
                 oWebClientCHECK = New ADUWebClient()
@@ -726,13 +726,13 @@ Partial Public Class ActiveDossierUploader
                 While bChecking
                     Application.DoEvents()
                 End While
-                Return iOnline <> 0
+                Return iOnline <> iServerStatus.Offline
             End If
         End If
     End Function
 
     Public Sub oTimer_Tick()
-        If Not iOnline = 3 Then
+        If Not iOnline = iServerStatus.OfflineByUser Then
             AddToLog("Verifying Server status", False)
             CheckServerStatus()
         End If

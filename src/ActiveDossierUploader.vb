@@ -134,7 +134,7 @@ Partial Public Class ActiveDossierUploader
         ' Attached after the saved position is applied, so applying it does not raise this
         ' handler.
         AddHandler Me.LocationChanged, AddressOf MyBase_LocationChanged
-        ChangeServerStatus(0, True)
+        ChangeServerStatus(iServerStatus.Offline, True)
         Text = String.Format("Active Dossier Uploader v{0}", System.Reflection.Assembly.GetExecutingAssembly().GetName().Version.ToString)
         ' The form stays hidden and transparent until MyBase_Shown decides between tray and
         ' window; hidden, it is not in the taskbar. Setting ShowInTaskbar here would make Mono
@@ -146,7 +146,7 @@ Partial Public Class ActiveDossierUploader
         InitDossierTable()
         InitQueue()
         btnUploadManually.Enabled = False
-        ChangeStatus(1)
+        ChangeStatus(iStates.GREEN)
         bDossier = CBool(cRegistry.MyITGet("EnableDossier"))
         bBattleResults = HasBattleResultsEnabled()
         bReplays = HasReplaysEnabled()
@@ -184,14 +184,14 @@ Partial Public Class ActiveDossierUploader
             Exit Sub
         End If
         If cRegistry.MyITGet("Offline") = "1" Then
-            ChangeServerStatus(3, False)
+            ChangeServerStatus(iServerStatus.OfflineByUser, False)
         End If
-        ' Status 3 (offline, set just above from the registry) skips the server check. Version
-        ' checks then also do not run, because they need status 1.
-        If iOnline <> 3 Then
+        ' OfflineByUser (set just above from the registry) skips the server check. Version
+        ' checks then also do not run, because they need Online.
+        If iOnline <> iServerStatus.OfflineByUser Then
             CheckServerStatus()
         End If
-        If iOnline = 1 Then
+        If iOnline = iServerStatus.Online Then
             CheckForNewVersionADU()
             CheckForNewVersionMods()
         End If
@@ -199,12 +199,11 @@ Partial Public Class ActiveDossierUploader
         CheckUploadingParameter()
         ADUSleep(2000)
         If oMF_FileDossier() IsNot Nothing Then
-            ' Queue type 1 is the dossier cache file. Its write time is kept so that later polls
-            ' can compare against it.
-            AddToQueue(1, oMF_FileDossier().FullName, False)
+            ' The dossier's write time is kept so that later polls can compare against it.
+            AddToQueue(iQueueTypes.Dossier, oMF_FileDossier().FullName, False)
             oDateLastDossierDate = oMF_FileDossier().LastWriteTime
             oDateLastDossierUpload = DateTime.Now
-            FillAndUploadQueues(7, False, False)
+            FillAndUploadQueues(iSources.Startup, False, False)
         End If
         Dim sProfileURL As String = cRegistry.MyITGet("ProfileURL").Trim
         ' A blank ProfileURL keeps the default profile link.
@@ -299,7 +298,7 @@ Partial Public Class ActiveDossierUploader
         ' The interval is re-read on every tick, so a changed polling setting takes effect from
         ' the next tick. Example: 60 seconds gives 60000 ms.
         oTimerADU.Interval = 1000 * GetPollingInterval()
-        FillAndUploadQueues(10, False, False)
+        FillAndUploadQueues(iSources.Timer, False, False)
     End Sub
 
     Public Sub StopTimerADU()
@@ -358,11 +357,10 @@ Partial Public Class ActiveDossierUploader
     End Sub
 
     Public Sub PrintRemaining()
-        ' Queue types: 1 is dossiers, 2 battle results, 3 replays, 4 ATS.
-        lblDossiers.Text = String.Format("{0}", FormatNumber(GetTypeItemCountFromnQueue(1), 0))
-        lblBattleResults.Text = String.Format("{0}", FormatNumber(GetTypeItemCountFromnQueue(2), 0))
-        lblReplays.Text = String.Format("{0}", FormatNumber(GetTypeItemCountFromnQueue(3), 0))
-        lblATS.Text = String.Format("{0}", FormatNumber(GetTypeItemCountFromnQueue(4), 0))
+        lblDossiers.Text = String.Format("{0}", FormatNumber(GetTypeItemCountFromnQueue(iQueueTypes.Dossier), 0))
+        lblBattleResults.Text = String.Format("{0}", FormatNumber(GetTypeItemCountFromnQueue(iQueueTypes.BattleResult), 0))
+        lblReplays.Text = String.Format("{0}", FormatNumber(GetTypeItemCountFromnQueue(iQueueTypes.Replay), 0))
+        lblATS.Text = String.Format("{0}", FormatNumber(GetTypeItemCountFromnQueue(iQueueTypes.ATS), 0))
     End Sub
 
     Private Sub ToolTip_Popup(ByVal sender As Object, ByVal e As PopupEventArgs) Handles ToolTip1.Popup

@@ -606,9 +606,8 @@ Public Class Configuration
     End Sub
 
     Private Sub btnInstallATS_Click(sender As Object, e As EventArgs) Handles btnInstallATS.Click
-        ' Install and uninstall need the program to be online (iOnline = 1). Otherwise nothing
-        ' changes.
-        If ActiveDossierUploader.iOnline <> 1 Then
+        ' Install and uninstall need the program to be online. Otherwise nothing changes.
+        If ActiveDossierUploader.iOnline <> ActiveDossierUploader.iServerStatus.Online Then
             MsgBox("Installing Mod is only possible while ADU is Online.", MsgBoxStyle.Exclamation, ActiveDossierUploader.Text)
             Return
         End If
@@ -634,7 +633,7 @@ Public Class Configuration
     End Sub
 
     Private Sub btnInstallBRR_Click(sender As Object, e As EventArgs) Handles btnInstallBRR.Click
-        If ActiveDossierUploader.iOnline <> 1 Then
+        If ActiveDossierUploader.iOnline <> ActiveDossierUploader.iServerStatus.Online Then
             MsgBox("Installing Mod is only possible while ADU is Online.", MsgBoxStyle.Exclamation, ActiveDossierUploader.Text)
             Return
         End If

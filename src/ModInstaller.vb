@@ -98,7 +98,7 @@ Public Class ModInstaller
 
     Public Sub InstallMod(ByVal sMod As String)
 
-        If ActiveDossierUploader.iOnline <> 1 Then
+        If ActiveDossierUploader.iOnline <> ActiveDossierUploader.iServerStatus.Online Then
             ActiveDossierUploader.AddToLog("Installing Mod is only possible while ADU is Online.", False)
             Exit Sub
         End If
