@@ -70,11 +70,11 @@ Partial Public Class ActiveDossierUploader
 
     Public Function GetBattleResultsFolder() As Dictionary(Of String, String)
 
-        If oMF_FileDossier() Is Nothing Then
+        If GetDossierFile() Is Nothing Then
             Return Nothing
         End If
 
-        If oMF_FileDossier.Exists = False Then
+        If GetDossierFile.Exists = False Then
             Return Nothing
         End If
 
@@ -86,7 +86,7 @@ Partial Public Class ActiveDossierUploader
             Return oDic
         End If
 
-        Dim oUserData() As String = GetNameFromDossier(oMF_FileDossier.Name, False, True)
+        Dim oUserData() As String = GetNameFromDossier(GetDossierFile.Name, False, True)
 
         Dim sBaseDir As String = Environ("APPDATA") & "\Wargaming.net\WorldOfTanks\" & "battle_results"
         Dim sDirectory As String = String.Empty
@@ -210,7 +210,7 @@ Partial Public Class ActiveDossierUploader
         oTableDossiers.Columns.Add("File", Type.GetType("System.String"), "")
         oTableDossiers.Columns.Add("Account", Type.GetType("System.String"), "")
         oTableDossiers.Columns.Add("Server", Type.GetType("System.String"), "")
-        ' LastChange must stay a DateTime so the "LastChange DESC" sort in oMF_FileDossier orders
+        ' LastChange must stay a DateTime so the "LastChange DESC" sort in GetDossierFile orders
         ' by time, not text.
         oTableDossiers.Columns.Add("LastChange", Type.GetType("System.DateTime"), "")
     End Sub
@@ -219,7 +219,7 @@ Partial Public Class ActiveDossierUploader
 
         InitDossierTable()
 
-        ' Returning here leaves the update time unchanged, so the next oMF_FileDossier call scans
+        ' Returning here leaves the update time unchanged, so the next GetDossierFile call scans
         ' again.
         If Directory.Exists(sDossierPath) = False Then
             AddToLog("Error: Dossier cache path " & sDossierPath & " does not exist!", False)
@@ -257,7 +257,7 @@ Partial Public Class ActiveDossierUploader
             sRealm = sRealm.Substring(0, sRealm.LastIndexOf(":"))
         End If
 
-        Return GetNameFromDossier(oMF_FileDossier.Name, True, True)(1) & "." & sRealm
+        Return GetNameFromDossier(GetDossierFile.Name, True, True)(1) & "." & sRealm
     End Function
 
     ''' <summary>
@@ -293,7 +293,7 @@ Partial Public Class ActiveDossierUploader
         Return String.Format("{0}.{1}", sUserName, sRealm)
     End Function
 
-    Public Function oMF_FileDossier() As FileInfo
+    Public Function GetDossierFile() As FileInfo
 
         ' The table is rebuilt when empty or older than one minute, so every call here may rescan
         ' the dossier folder.
@@ -336,7 +336,7 @@ Partial Public Class ActiveDossierUploader
         Dim sReturn As String = cRegistry.MyITGet("DossierUserOverride").Trim
         ' Override values shorter than two characters or equal to "0" mean no override.
         If sReturn.Length < 2 Or sReturn = "0" Then
-            sReturn = getUsername(oMF_FileDossier.Name)
+            sReturn = getUsername(GetDossierFile.Name)
         End If
         AddToLog("Using Username: " & sReturn, True)
 
@@ -347,7 +347,7 @@ Partial Public Class ActiveDossierUploader
 
         Dim sReturn As String = cRegistry.MyITGet("DossierRealmOverride").Trim
         If sReturn.Length < 2 Or sReturn = "0" Then
-            sReturn = getRealm(oMF_FileDossier.Name)
+            sReturn = getRealm(GetDossierFile.Name)
         End If
 
 
@@ -507,7 +507,7 @@ Partial Public Class ActiveDossierUploader
                 ' counts as unsent.
                 Dim sFilemd5 As String = md5(fFile.Name & fFile.LastWriteTime).ToUpper()
 
-                If HasFileBeenSendet(sFilemd5) Then Continue For
+                If HasFileBeenSent(sFilemd5) Then Continue For
 
                 ' Only replays between 15 minutes and 21 days old are queued; newer ones are left
                 ' for a later pass.
@@ -537,7 +537,7 @@ Partial Public Class ActiveDossierUploader
             For Each fFile As FileInfo In New DirectoryInfo(LocalCachePath & "\OfflineBackup\Replay").GetFiles("*.wotreplay")
                 Dim sFilemd5 As String = md5(fFile.Name & fFile.LastWriteTime).ToUpper()
 
-                If HasFileBeenSendet(sFilemd5) Then Continue For
+                If HasFileBeenSent(sFilemd5) Then Continue For
 
                 If IsValidReplay(fFile, False) = True Then
                     AddToQueue(iQueueTypes.Replay, fFile.FullName, False)
@@ -553,7 +553,7 @@ Partial Public Class ActiveDossierUploader
             For Each fFile As FileInfo In New DirectoryInfo(LocalCachePath & "\OfflineBackup\WoWSReplay").GetFiles("*.wowsreplay")
                 Dim sFilemd5 As String = md5(fFile.Name & fFile.LastWriteTime).ToUpper()
 
-                If HasFileBeenSendet(sFilemd5) Then Continue For
+                If HasFileBeenSent(sFilemd5) Then Continue For
 
                 If IsValidReplay(fFile, False) = True Then
                     AddToQueue(iQueueTypes.ReplayWoWS, fFile.FullName, False)
@@ -628,11 +628,11 @@ Partial Public Class ActiveDossierUploader
 
         Dim oDic As New Dictionary(Of String, Integer)
 
-        If oMF_FileDossier() Is Nothing Then
+        If GetDossierFile() Is Nothing Then
             Return Nothing
         End If
 
-        If oMF_FileDossier.Exists = False Then
+        If GetDossierFile.Exists = False Then
             Return Nothing
         End If
 

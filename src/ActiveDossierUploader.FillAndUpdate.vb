@@ -39,11 +39,11 @@ Partial Public Class ActiveDossierUploader
                     Else
                         Dim md5Name As String = md5(fil.Name & fil.LastWriteTime).ToUpper()
 
-                        If Not HasFileBeenSendet(md5Name) Then
+                        If Not HasFileBeenSent(md5Name) Then
                             Try
                                 Dim TextData As String = System.IO.File.ReadAllText(fil.FullName, System.Text.Encoding.Default)
                                 Dim md5Contents As String = md5(TextData).ToUpper()
-                                If HasFileBeenSendet(md5Contents) Then Continue For
+                                If HasFileBeenSent(md5Contents) Then Continue For
 
                                 AddToQueue(iQueueTypes.ATS, fil.FullName, False)
                                 AddToCache(md5Contents)
@@ -192,9 +192,9 @@ Partial Public Class ActiveDossierUploader
 
 
         CreateOfflineDirectory(sBackupDirectory)
-        If Directory.Exists(sBackupDirectory & "\" & oMF_FileDossier.Name) Then
+        If Directory.Exists(sBackupDirectory & "\" & GetDossierFile.Name) Then
             Try
-                Directory.Move(sBackupDirectory & "\" & oMF_FileDossier.Name, sBackupDirectory & "\" & GetFullNameFromDossier(oMF_FileDossier.Name))
+                Directory.Move(sBackupDirectory & "\" & GetDossierFile.Name, sBackupDirectory & "\" & GetFullNameFromDossier(GetDossierFile.Name))
             Catch ex As Exception
                 AddToLog("Error: Cannot move Backup Directory " & sBackupDirectory & ex.Message.ToString, True)
             End Try
@@ -265,7 +265,7 @@ Partial Public Class ActiveDossierUploader
                 For Each fil As FileInfo In fils
                     Dim md5Name As String = md5(fil.Name & fil.LastWriteTime).ToUpper
 
-                    If HasFileBeenSendet(md5Name) Then Continue For
+                    If HasFileBeenSent(md5Name) Then Continue For
                     If Not CheckForNulledBattleResultFile(fil) Then Continue For
 
                     AddToQueue(iQueueTypes.BattleResult, fil.FullName, False)
@@ -279,7 +279,7 @@ Partial Public Class ActiveDossierUploader
                 For Each fil As FileInfo In fils
                     Dim md5Name As String = md5(fil.Name & fil.LastWriteTime).ToUpper
 
-                    If HasFileBeenSendet(md5Name) Then Continue For
+                    If HasFileBeenSent(md5Name) Then Continue For
                     If Not CheckForNulledBattleResultFile(fil) Then Continue For
 
                     AddToQueue(iQueueTypes.BattleResult, fil.FullName, False)

@@ -373,7 +373,7 @@ Partial Public Class ActiveDossierUploader
             Exit Sub
         End If
 
-        If Not oMF_FileDossier().Exists Then
+        If Not GetDossierFile().Exists Then
             NothingToDo()
             Exit Sub
         End If
@@ -381,7 +381,7 @@ Partial Public Class ActiveDossierUploader
         ' The queue is emptied before the dossier is queued again, so rows from before the
         ' settings change are dropped.
         oTableQueue.Rows.Clear()
-        ChangeDossier(oMF_FileDossier().FullName, True)
+        ChangeDossier(GetDossierFile().FullName, True)
 
         FillAndUploadQueues(iSources.Configuration, False, False)
 
@@ -436,14 +436,14 @@ Partial Public Class ActiveDossierUploader
         Else
             ' bMessage only decides whether the entry also appears in the list.
             If (bMessage) Then
-                AddToLog(String.Format("Changed dossier to {0}.{1}", getUsername(oMF_FileDossier().Name), getRealm(oMF_FileDossier().Name)))
+                AddToLog(String.Format("Changed dossier to {0}.{1}", getUsername(GetDossierFile().Name), getRealm(GetDossierFile().Name)))
             Else
-                AddToLog(String.Format("Changed dossier to {0}.{1}", getUsername(oMF_FileDossier().Name), getRealm(oMF_FileDossier().Name)), True)
+                AddToLog(String.Format("Changed dossier to {0}.{1}", getUsername(GetDossierFile().Name), getRealm(GetDossierFile().Name)), True)
             End If
             If (iOnline = iServerStatus.Online) Then
-                AddToQueue(iQueueTypes.Dossier, oMF_FileDossier().FullName, False)
+                AddToQueue(iQueueTypes.Dossier, GetDossierFile().FullName, False)
                 Try
-                    oDateLastDossierDate = oMF_FileDossier().LastWriteTime
+                    oDateLastDossierDate = GetDossierFile().LastWriteTime
                 Catch ex As Exception
                     oDateLastDossierDate = Date.Now
                 End Try
@@ -488,10 +488,10 @@ Partial Public Class ActiveDossierUploader
         End If
 
         If (HasItemsInQueue()) Then
-            If (MsgBox(String.Format("There are {0} files remaining for upload", GetTypeItemCountFromnQueue(iQueueTypes.Dossier) + _
-                                                                                 GetTypeItemCountFromnQueue(iQueueTypes.BattleResult) + _
-                                                                                 GetTypeItemCountFromnQueue(iQueueTypes.Replay) + _
-                                                                                 GetTypeItemCountFromnQueue(iQueueTypes.ATS) _
+            If (MsgBox(String.Format("There are {0} files remaining for upload", GetTypeItemCountFromQueue(iQueueTypes.Dossier) + _
+                                                                                 GetTypeItemCountFromQueue(iQueueTypes.BattleResult) + _
+                                                                                 GetTypeItemCountFromQueue(iQueueTypes.Replay) + _
+                                                                                 GetTypeItemCountFromQueue(iQueueTypes.ATS) _
                                      ) & vbCrLf & vbCrLf & _
                               "Do you want to upload the remaining files?" & vbCrLf, vbQuestion + vbYesNo, Me.Text) = vbYes) Then
                 bConfirmedExit = True
@@ -832,7 +832,7 @@ Partial Public Class ActiveDossierUploader
         FillBattleResultQueue()
         FillReplaysQueue()
         FillATSQueue()
-        If (Not oMF_FileDossier() Is Nothing) Then
+        If (Not GetDossierFile() Is Nothing) Then
             ' The dossier is queued again only when both hold: the last queued upload is more than
             ' 15 minutes old, and the file's write time differs from the stored one. For example,
             ' if it was queued at 12:00 and rewritten at 12:05, it waits for the first fill after
@@ -840,10 +840,10 @@ Partial Public Class ActiveDossierUploader
             If (oDateLastDossierUpload < Date.Now.AddMinutes(-15)) Then
                 ' Re-reads the file's attributes so LastWriteTime reflects the disk now rather
                 ' than the value read earlier.
-                oMF_FileDossier().Refresh()
-                If (oDateLastDossierDate <> oMF_FileDossier().LastWriteTime) Then
-                    AddToQueue(iQueueTypes.Dossier, oMF_FileDossier().FullName, True)
-                    oDateLastDossierDate = oMF_FileDossier().LastWriteTime
+                GetDossierFile().Refresh()
+                If (oDateLastDossierDate <> GetDossierFile().LastWriteTime) Then
+                    AddToQueue(iQueueTypes.Dossier, GetDossierFile().FullName, True)
+                    oDateLastDossierDate = GetDossierFile().LastWriteTime
                     oDateLastDossierUpload = Date.Now
                 Else
                     AddToLog("DOSSIER ADD LWT", True)

@@ -72,8 +72,8 @@ Partial Public Class ActiveDossierUploader
         AddToLog("DEBUG OFFLINE CACHE VERIFY START", True)
 
 
-        If Not Me.oMF_FileDossier Is Nothing Then
-            AddToLog("DEBUG OFFLINE CACHE VERIFY FOR " & GetFullNameFromDossier(Me.oMF_FileDossier.Name), True)
+        If Not Me.GetDossierFile Is Nothing Then
+            AddToLog("DEBUG OFFLINE CACHE VERIFY FOR " & GetFullNameFromDossier(Me.GetDossierFile.Name), True)
 
             ' This call also deletes empty backup folders as a side effect, so directories can
             ' disappear before the scans below.
@@ -88,9 +88,9 @@ Partial Public Class ActiveDossierUploader
 
 
             'New Cache Folders with users name in them
-            If Directory.Exists(LocalCachePath & "\OfflineBackup\" & GetFullNameFromDossier(Me.oMF_FileDossier.Name) & "\Dossier") Then
+            If Directory.Exists(LocalCachePath & "\OfflineBackup\" & GetFullNameFromDossier(Me.GetDossierFile.Name) & "\Dossier") Then
 
-                Dim oD As New DirectoryInfo(LocalCachePath & "\OfflineBackup\" & GetFullNameFromDossier(Me.oMF_FileDossier.Name) & "\Dossier")
+                Dim oD As New DirectoryInfo(LocalCachePath & "\OfflineBackup\" & GetFullNameFromDossier(Me.GetDossierFile.Name) & "\Dossier")
                 Dim oFiles As FileInfo() = oD.GetFiles("*.dat")
                 Dim oFile As FileInfo
                 For Each oFile In oFiles
@@ -99,9 +99,9 @@ Partial Public Class ActiveDossierUploader
 
             End If
             ' Get Battle Result Files
-            If Directory.Exists(LocalCachePath & "\OfflineBackup\" & GetFullNameFromDossier(Me.oMF_FileDossier.Name) & "\BattleResult") Then
+            If Directory.Exists(LocalCachePath & "\OfflineBackup\" & GetFullNameFromDossier(Me.GetDossierFile.Name) & "\BattleResult") Then
 
-                Dim oD As New DirectoryInfo(LocalCachePath & "\OfflineBackup\" & GetFullNameFromDossier(Me.oMF_FileDossier.Name) & "\BattleResult")
+                Dim oD As New DirectoryInfo(LocalCachePath & "\OfflineBackup\" & GetFullNameFromDossier(Me.GetDossierFile.Name) & "\BattleResult")
                 Dim oFiles As FileInfo() = oD.GetFiles("*.dat")
                 Dim oFile As FileInfo
                 For Each oFile In oFiles
@@ -109,9 +109,9 @@ Partial Public Class ActiveDossierUploader
                 Next
             End If
             ' Get Replay Files
-            If Directory.Exists(LocalCachePath & "\OfflineBackup\" & GetFullNameFromDossier(Me.oMF_FileDossier.Name) & "\Replay") Then
+            If Directory.Exists(LocalCachePath & "\OfflineBackup\" & GetFullNameFromDossier(Me.GetDossierFile.Name) & "\Replay") Then
 
-                Dim oD As New DirectoryInfo(LocalCachePath & "\OfflineBackup\" & GetFullNameFromDossier(Me.oMF_FileDossier.Name) & "\Replay")
+                Dim oD As New DirectoryInfo(LocalCachePath & "\OfflineBackup\" & GetFullNameFromDossier(Me.GetDossierFile.Name) & "\Replay")
                 Dim oFiles As FileInfo() = oD.GetFiles("*.wotreplay")
                 Dim oFile As FileInfo
                 For Each oFile In oFiles
@@ -196,7 +196,7 @@ Partial Public Class ActiveDossierUploader
     Public Function HasOfflineFiles() As Boolean
         iDossiers = 0
 
-        If Me.oMF_FileDossier Is Nothing Then
+        If Me.GetDossierFile Is Nothing Then
             Return False
         End If
 
@@ -212,22 +212,22 @@ Partial Public Class ActiveDossierUploader
             Return True
         End If
 
-        If DoHasOfflineFiles(LocalCachePath & "\OfflineBackup\" & Me.oMF_FileDossier.Name & "\Dossier", "*.dat") Then
+        If DoHasOfflineFiles(LocalCachePath & "\OfflineBackup\" & Me.GetDossierFile.Name & "\Dossier", "*.dat") Then
             Return True
         End If
 
-        If DoHasOfflineFiles(LocalCachePath & "\OfflineBackup\" & Me.oMF_FileDossier.Name & "\BattleResult", "*.dat") Then
+        If DoHasOfflineFiles(LocalCachePath & "\OfflineBackup\" & Me.GetDossierFile.Name & "\BattleResult", "*.dat") Then
             Return True
         End If
 
-        If DoHasOfflineFiles(LocalCachePath & "\OfflineBackup\" & Me.oMF_FileDossier.Name & "\Replay", "*.wotreplay") Then
+        If DoHasOfflineFiles(LocalCachePath & "\OfflineBackup\" & Me.GetDossierFile.Name & "\Replay", "*.wotreplay") Then
             Return True
         End If
 
 
         ' The Name parent is removed only after its three subfolders were checked above and
         ' deleted when empty.
-        Dim oDirInfo As New DirectoryInfo(LocalCachePath & "\OfflineBackup\" & Me.oMF_FileDossier.Name)
+        Dim oDirInfo As New DirectoryInfo(LocalCachePath & "\OfflineBackup\" & Me.GetDossierFile.Name)
         If oDirInfo.Exists Then
             If oDirInfo.GetDirectories().Length = 0 And oDirInfo.GetFiles.Length = 0 Then
                 Try
@@ -239,15 +239,15 @@ Partial Public Class ActiveDossierUploader
 
         End If
 
-        If DoHasOfflineFiles(LocalCachePath & "\OfflineBackup\" & GetFullNameFromDossier(Me.oMF_FileDossier.Name) & "\Dossier", "*.dat") Then
+        If DoHasOfflineFiles(LocalCachePath & "\OfflineBackup\" & GetFullNameFromDossier(Me.GetDossierFile.Name) & "\Dossier", "*.dat") Then
             Return True
         End If
 
-        If DoHasOfflineFiles(LocalCachePath & "\OfflineBackup\" & GetFullNameFromDossier(Me.oMF_FileDossier.Name) & "\BattleResult", "*.dat") Then
+        If DoHasOfflineFiles(LocalCachePath & "\OfflineBackup\" & GetFullNameFromDossier(Me.GetDossierFile.Name) & "\BattleResult", "*.dat") Then
             Return True
         End If
 
-        If DoHasOfflineFiles(LocalCachePath & "\OfflineBackup\" & GetFullNameFromDossier(Me.oMF_FileDossier.Name) & "\Replay", "*.wotreplay") Then
+        If DoHasOfflineFiles(LocalCachePath & "\OfflineBackup\" & GetFullNameFromDossier(Me.GetDossierFile.Name) & "\Replay", "*.wotreplay") Then
             Return True
         End If
 
@@ -347,7 +347,7 @@ Partial Public Class ActiveDossierUploader
         Dim oRow As DataRow
         ' Testing if file has been Uploaded sucsessfull with this MD5, Offline files will be skipped.
         If Not bIgnoreMD5 And (iType = iQueueTypes.Replay Or iType = iQueueTypes.BattleResult) Then
-            If HasFileBeenSendet(sMD5) Then
+            If HasFileBeenSent(sMD5) Then
                 If sFile.Replace("/", "\").Contains("\OfflineBackup\") Then
                     DeleteFile(sFile)
                 End If
@@ -622,7 +622,7 @@ Partial Public Class ActiveDossierUploader
         End If
     End Function
 
-    Public Function GetTypeItemCountFromnQueue(ByVal iType As Integer) As Integer
+    Public Function GetTypeItemCountFromQueue(ByVal iType As Integer) As Integer
         Dim iResult As Integer = 0 + _
         Me.oTableQueue.Select("Type=" & iType & " AND Status=" & iQueueStatus.Queued).Length + _
         Me.oTableQueue.Select("Type=" & iType & " AND Status=" & iQueueStatus.Error).Length

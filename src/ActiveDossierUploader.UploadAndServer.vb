@@ -79,7 +79,7 @@ Partial Public Class ActiveDossierUploader
             Application.DoEvents()
 
             oWebClientQueue.setContentType = "application/octet-stream"
-            oWebClientQueue.setReferer = FilterLogins(oMF_FileDossier.Name)
+            oWebClientQueue.setReferer = FilterLogins(GetDossierFile.Name)
             oWebClientQueue.setRealm = getRealm()
             oWebClientQueue.setUsername = getUsername
             oSW = New Stopwatch
@@ -431,7 +431,7 @@ Partial Public Class ActiveDossierUploader
     ''' </summary>
     Public Sub ReadSentFileToDB(sFile As String, bArchive As Boolean)
         If bArchive = True Then
-            DoRealSentFile(sFile, bArchive)
+            DoReadSentFile(sFile, bArchive)
         Else
             Dim oBW As BackgroundWorker
             oBW = New BackgroundWorker
@@ -451,10 +451,10 @@ Partial Public Class ActiveDossierUploader
     End Sub
 
     Private Sub oBW_DoWork(sender As Object, e As System.ComponentModel.DoWorkEventArgs)
-        Call DoRealSentFile(LocalCachePath + "\UploadedQueue.txt", False)
+        Call DoReadSentFile(LocalCachePath + "\UploadedQueue.txt", False)
     End Sub
 
-    Public Sub DoRealSentFile(sFile As String, bArchive As Boolean)
+    Public Sub DoReadSentFile(sFile As String, bArchive As Boolean)
         If File.Exists(sFile) Then
             Dim reader As StreamReader = New StreamReader(sFile, System.Text.Encoding.Default)
             Dim iCount As Integer = 0
@@ -465,7 +465,7 @@ Partial Public Class ActiveDossierUploader
                 If bArchive Then
                     sMD5 = md5(sMD5)
                 End If
-                ' Stored hashes are upper case, so HasFileBeenSendet matches only upper-case
+                ' Stored hashes are upper case, so HasFileBeenSent matches only upper-case
                 ' input.
                 sMD5 = sMD5.ToUpper
                 iCount = iCount + 1
@@ -494,13 +494,13 @@ Partial Public Class ActiveDossierUploader
         Return New Integer() {iSpeed(0), iSpeed(1)}
     End Function
 
-    Public Function HasFileBeenSendet(sMD5 As String) As Boolean
+    Public Function HasFileBeenSent(sMD5 As String) As Boolean
         ' sMD5 is placed in the filter expression without escaping, so it must not contain a
         ' single quote.
         If oSentFiles.Select("MD5='" + sMD5 + "'").Length > 0 Then
-            HasFileBeenSendet = True
+            HasFileBeenSent = True
         Else
-            HasFileBeenSendet = False
+            HasFileBeenSent = False
         End If
     End Function
 
@@ -590,7 +590,7 @@ Partial Public Class ActiveDossierUploader
         Me.Refresh()
     End Sub
 
-    Public Sub oWebClientCHECK_UploadFileCompleted(sender As Object, e As DownloadStringCompletedEventArgs) Handles oWebClientCHECK.DownloadStringCompleted
+    Public Sub oWebClientCHECK_DownloadStringCompleted(sender As Object, e As DownloadStringCompletedEventArgs) Handles oWebClientCHECK.DownloadStringCompleted
         sLastOfflineMessage = "Server is offline"
         Dim sResult As String = "BUSY"
         ' On a failed request the error text usually lacks "<response>". The document then stays
@@ -720,7 +720,7 @@ Partial Public Class ActiveDossierUploader
                     AddToLog("Error: " + ex.Message.ToString, False)
                 End Try
 
-                ' Busy-waits without sleeping until oWebClientCHECK_UploadFileCompleted clears
+                ' Busy-waits without sleeping until oWebClientCHECK_DownloadStringCompleted clears
                 ' bChecking. If DownloadStringAsync threw, the flag stays False and the loop is
                 ' skipped.
                 While bChecking

@@ -16,14 +16,14 @@ Partial Public Class ActiveDossierUploader
 			If HasWorldOfTanksEXE(sCurrentSet) Then Return sCurrentSet
 			' The dialog is shown at most once per run unless bReset is passed; after that, the
 			' stored value is returned even without the exe.
-			If sAskedForWoTRoot Then Return sCurrentSet
+			If bAskedForWoTRoot Then Return sCurrentSet
 		End If
 
 		Dim objFolderBrowser As New FolderBrowserDialog
 		objFolderBrowser.SelectedPath = sCurrentSet
 		objFolderBrowser.Description = "Please select your WoT Directory, where you have installed WoT."
 		objFolderBrowser.ShowNewFolderButton = False
-		sAskedForWoTRoot = True
+		bAskedForWoTRoot = True
 		' On cancel or a wrong folder, the default path is written to the registry.
 		If Not objFolderBrowser.ShowDialog() = System.Windows.Forms.DialogResult.OK Then
 			Call cRegistry.MyITSet("WoTRoot", sDefault)

@@ -109,7 +109,7 @@ Partial Public Class ActiveDossierUploader
     Public bCancel As Boolean = False
     Private bRetry As Boolean = False
     Public sWoTRoot As String = String.Empty
-    Public sAskedForWoTRoot As Boolean = False
+    Public bAskedForWoTRoot As Boolean = False
 
     Public Sub New()
         InitializeComponent()
@@ -198,10 +198,10 @@ Partial Public Class ActiveDossierUploader
         CleanUpLog()
         CheckUploadingParameter()
         ADUSleep(2000)
-        If oMF_FileDossier() IsNot Nothing Then
+        If GetDossierFile() IsNot Nothing Then
             ' The dossier's write time is kept so that later polls can compare against it.
-            AddToQueue(iQueueTypes.Dossier, oMF_FileDossier().FullName, False)
-            oDateLastDossierDate = oMF_FileDossier().LastWriteTime
+            AddToQueue(iQueueTypes.Dossier, GetDossierFile().FullName, False)
+            oDateLastDossierDate = GetDossierFile().LastWriteTime
             oDateLastDossierUpload = DateTime.Now
             FillAndUploadQueues(iSources.Startup, False, False)
         End If
@@ -357,10 +357,10 @@ Partial Public Class ActiveDossierUploader
     End Sub
 
     Public Sub PrintRemaining()
-        lblDossiers.Text = String.Format("{0}", FormatNumber(GetTypeItemCountFromnQueue(iQueueTypes.Dossier), 0))
-        lblBattleResults.Text = String.Format("{0}", FormatNumber(GetTypeItemCountFromnQueue(iQueueTypes.BattleResult), 0))
-        lblReplays.Text = String.Format("{0}", FormatNumber(GetTypeItemCountFromnQueue(iQueueTypes.Replay), 0))
-        lblATS.Text = String.Format("{0}", FormatNumber(GetTypeItemCountFromnQueue(iQueueTypes.ATS), 0))
+        lblDossiers.Text = String.Format("{0}", FormatNumber(GetTypeItemCountFromQueue(iQueueTypes.Dossier), 0))
+        lblBattleResults.Text = String.Format("{0}", FormatNumber(GetTypeItemCountFromQueue(iQueueTypes.BattleResult), 0))
+        lblReplays.Text = String.Format("{0}", FormatNumber(GetTypeItemCountFromQueue(iQueueTypes.Replay), 0))
+        lblATS.Text = String.Format("{0}", FormatNumber(GetTypeItemCountFromQueue(iQueueTypes.ATS), 0))
     End Sub
 
     Private Sub ToolTip_Popup(ByVal sender As Object, ByVal e As PopupEventArgs) Handles ToolTip1.Popup

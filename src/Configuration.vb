@@ -557,7 +557,7 @@ Public Class Configuration
         HandleCheckDossier()
     End Sub
 
-    Private Sub btnDeleteReplay_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles chkDeleteReplays.CheckedChanged
+    Private Sub chkDeleteReplays_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles chkDeleteReplays.CheckedChanged
         If chkDeleteReplays.Checked Then ' Decision stands, if enabled
             cRegistry.MyITSet("DeleteReplays", "1")
         Else
@@ -719,7 +719,7 @@ Public Class Configuration
         ' Clearing both the cached root and the asked flag makes GetWoTRoot(True) prompt again
         ' instead of returning the previous value.
         ActiveDossierUploader.sWoTRoot = String.Empty
-        ActiveDossierUploader.sAskedForWoTRoot = False
+        ActiveDossierUploader.bAskedForWoTRoot = False
         ActiveDossierUploader.sWoTRoot = ActiveDossierUploader.GetWoTRoot(True)
         lblWoTRoot.Text = ActiveDossierUploader.sWoTRoot
         bATSStatus = ActiveDossierUploader.HasATSEnabled()

@@ -4,7 +4,7 @@
 ''' </summary>
 Public Class ModInstaller
     Private Shared syncRoot As Object = New Object
-    Private Shared o_clsFunctions As ModInstaller
+    Private Shared oInstance As ModInstaller
     Private oModTable As New DataTable
 
     Public Sub InitModDB(ByVal bClear As Boolean)
@@ -340,12 +340,12 @@ Public Class ModInstaller
     ''' </summary>
     Public Shared ReadOnly Property GI() As ModInstaller
         Get
-            If (o_clsFunctions Is Nothing) Then
+            If (oInstance Is Nothing) Then
                 SyncLock syncRoot
-                    o_clsFunctions = New ModInstaller()
+                    oInstance = New ModInstaller()
                 End SyncLock
             End If
-            Return o_clsFunctions
+            Return oInstance
         End Get
     End Property
 End Class

@@ -53,7 +53,7 @@ Public Class JobTests
                Assert.Equal("ONLINE", ADU.lblServerStatus.Text)
                Assert.Equal("Custom Speed", ADU.lblThrottleSpeed.Text)
                Assert.StartsWith("Polling: ", ADU.lblPollingInterval.Text)
-               Assert.Equal(sDossier, ADU.oMF_FileDossier().Name)
+               Assert.Equal(sDossier, ADU.GetDossierFile().Name)
            End Sub)
         Dim sFiles() As String = Uploaded("dossier")
         Assert.Single(sFiles)
@@ -467,7 +467,7 @@ Public Class JobTests
                ADU.ChangeQueueStatus(oRow, 3)
                Assert.Equal(Q.Failed, CType(oRow("Status"), Q))
                Assert.Equal(2000, CInt(oRow("Rank")))
-               Assert.True(ADU.HasFileBeenSendet(CStr(oRow("MD5"))))
+               Assert.True(ADU.HasFileBeenSent(CStr(oRow("MD5"))))
            End Sub)
     End Sub
 
