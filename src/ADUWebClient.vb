@@ -137,14 +137,14 @@ Public Class ADUWebClient : Inherits WebClient
 
 		'''Get Actual Speed, increase command interval by every Speed
 		Dim aiSpeed As Integer() = ActiveDossierUploader.getSpeed(oFileInfo)
-		Dim oDossierFileStream As FileStream = Nothing
+		Dim oFileStream As FileStream = Nothing
 		Try
-			oDossierFileStream = New FileStream(oFileInfo.FullName, FileMode.Open, FileAccess.Read, FileShare.Read, aiSpeed(1))
+			oFileStream = New FileStream(oFileInfo.FullName, FileMode.Open, FileAccess.Read, FileShare.Read, aiSpeed(1))
 		Catch ex As Exception
 			_Error = "Error while reading File Stream" & ex.Message
 			_ErrorException = ex
 			If Not request Is Nothing Then request = Nothing
-			If Not oDossierFileStream Is Nothing Then oDossierFileStream.Close()
+			If Not oFileStream Is Nothing Then oFileStream.Close()
 			Return New String() {1, _Error, iHttpStatusCodeStr, 0}
 		End Try
 		Dim requestStream As ThrottledStream = Nothing
@@ -155,13 +155,13 @@ Public Class ADUWebClient : Inherits WebClient
 			_Error = "Error while creating Throttling " & ex.Message
 			_ErrorException = ex
 			If Not request Is Nothing Then request = Nothing
-			If Not oDossierFileStream Is Nothing Then oDossierFileStream.Close()
+			If Not oFileStream Is Nothing Then oFileStream.Close()
 
 			Return New String() {1, _Error, iHttpStatusCodeStr, 0}
 		End Try
 
 		Dim bBuffer(aiSpeed(1) - 1) As Byte
-		Dim lngTotalFileSize As Long = 0
+		Dim lngBytesRead As Long = 0
 		Dim lngSpeed As Integer = aiSpeed(0)
 
 		''' Start Stopwatch to calculate current speed. 
@@ -169,21 +169,21 @@ Public Class ADUWebClient : Inherits WebClient
 		_Progress = 0
 		' With an empty file the first read returns 0, so the loop and its division by the file
 		' length are skipped.
-		Dim oReadCount = oDossierFileStream.Read(bBuffer, 0, aiSpeed(1))
+		Dim iReadCount = oFileStream.Read(bBuffer, 0, aiSpeed(1))
 		''' Upload file until all data has been processed
 		Try
-			While oReadCount > 0
+			While iReadCount > 0
 				''' Evaluate current Progress
-				_Progress = (CInt((lngTotalFileSize / oFileInfo.Length) * 100))
+				_Progress = (CInt((lngBytesRead / oFileInfo.Length) * 100))
 				''' Calculate current Speed
-				_CurrentSpeed = (lngTotalFileSize / oSW.Elapsed.TotalSeconds) / 1024
+				_CurrentSpeed = (lngBytesRead / oSW.Elapsed.TotalSeconds) / 1024
 				''' Write Buffer to Stream
-				requestStream.Write(bBuffer, 0, oReadCount)
+				requestStream.Write(bBuffer, 0, iReadCount)
 				''' Get next Packet
-				oReadCount = oDossierFileStream.Read(bBuffer, 0, aiSpeed(1))
+				iReadCount = oFileStream.Read(bBuffer, 0, aiSpeed(1))
 				' Only reads after the first are counted; a 1000-byte file in 400-byte chunks
 				' shows progress 0, 40 and 60, then 100 after the loop.
-				lngTotalFileSize += oReadCount
+				lngBytesRead += iReadCount
 				''' Cancel Upload when set
 				If _Cancel Then
 					If Not requestStream Is Nothing Then
@@ -193,8 +193,8 @@ Public Class ADUWebClient : Inherits WebClient
 							''' Set request to Nothing
 							request = Nothing
 						End If
-						If Not oDossierFileStream Is Nothing Then
-							oDossierFileStream.Close()
+						If Not oFileStream Is Nothing Then
+							oFileStream.Close()
 						End If
 						If Not requestStream Is Nothing Then
 							requestStream.Close()
@@ -212,7 +212,7 @@ Public Class ADUWebClient : Inherits WebClient
 			_Error = "Error while uploading data to jalvaVex " & ex.Message
 			_ErrorException = ex
 			If Not request Is Nothing Then request = Nothing
-			If Not oDossierFileStream Is Nothing Then oDossierFileStream.Close()
+			If Not oFileStream Is Nothing Then oFileStream.Close()
 
 			Return New String() {1, _Error, iHttpStatusCodeStr, 0}
 		End Try
@@ -236,11 +236,11 @@ Public Class ADUWebClient : Inherits WebClient
 			_Error = "Error while uploading data to jalvaVex " & ex.Message
 			_ErrorException = ex
 			If Not request Is Nothing Then request = Nothing
-			If Not oDossierFileStream Is Nothing Then oDossierFileStream.Close()
+			If Not oFileStream Is Nothing Then oFileStream.Close()
 			Return New String() {1, _Error, iHttpStatusCodeStr, 0}
 		End Try
 		If Not request Is Nothing Then request = Nothing
-		If Not oDossierFileStream Is Nothing Then oDossierFileStream.Close()
+		If Not oFileStream Is Nothing Then oFileStream.Close()
 		Dim sResponse As String = strServerResponseJSON
 		Return New String() {iHttpStatusCode, sResponse.Trim(), iHttpStatusCodeStr, _CurrentSpeed}
 

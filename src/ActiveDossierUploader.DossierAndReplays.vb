@@ -20,7 +20,7 @@ Partial Public Class ActiveDossierUploader
         oRead = New BinaryReader(oFs)
 
         Dim sResult As String = String.Empty
-        Dim bNULL As Boolean = False
+        Dim bNotNulled As Boolean = False
 
         ' True means at least one of the first 10 bytes is non-zero; a read error leaves the
         ' result False.
@@ -28,7 +28,7 @@ Partial Public Class ActiveDossierUploader
             Dim bBuff As Byte() = oRead.ReadBytes(10)
             For Each b As Byte In bBuff
                 If b > 0 Then
-                    bNULL = True
+                    bNotNulled = True
                 End If
             Next
         Catch ex As Exception
@@ -38,9 +38,9 @@ Partial Public Class ActiveDossierUploader
         oRead.Close()
         oFs.Close()
 
-        AddToLog("CheckForNulledBattleResult: " & oFile.Name & ": " & IIf(bNULL = True, "File is NOT NULLED", "NULL!"), True)
+        AddToLog("CheckForNulledBattleResult: " & oFile.Name & ": " & IIf(bNotNulled = True, "File is NOT NULLED", "NULL!"), True)
 
-        Return bNULL
+        Return bNotNulled
     End Function
 
     ''' <summary>
@@ -640,13 +640,13 @@ Partial Public Class ActiveDossierUploader
             Return oDic
         End If
 
-        Dim sSend As String = cRegistry.MyITGet("ReplayDirectory")
+        Dim sReplayDirectory As String = cRegistry.MyITGet("ReplayDirectory")
 
-        If Not Directory.Exists(sSend) Then
+        If Not Directory.Exists(sReplayDirectory) Then
             Return oDic
         End If
 
-        oDic.Add(sSend, iQueueTypes.Replay)
+        oDic.Add(sReplayDirectory, iQueueTypes.Replay)
 
         Return oDic
     End Function
@@ -659,13 +659,13 @@ Partial Public Class ActiveDossierUploader
             Return oDic
         End If
 
-        Dim sSend As String = cRegistry.MyITGet("WoWSReplayDirectory")
+        Dim sReplayDirectory As String = cRegistry.MyITGet("WoWSReplayDirectory")
 
-        If Not Directory.Exists(sSend) Then
+        If Not Directory.Exists(sReplayDirectory) Then
             Return oDic
         End If
 
-        oDic.Add(sSend, iQueueTypes.ReplayWoWS)
+        oDic.Add(sReplayDirectory, iQueueTypes.ReplayWoWS)
 
         Return oDic
     End Function

@@ -81,9 +81,9 @@ Partial Public Class ActiveDossierUploader
     End Function
 
     Public Function HasATSEnabled() As Boolean
-        Dim iStatusATS As Boolean = ModInstaller.GI.GetModStatus("ATS")
-        AddToLog("DEBUG: ATS Status: " & iStatusATS, True)
-        If iStatusATS Then
+        Dim bStatus As Boolean = ModInstaller.GI.GetModStatus("ATS")
+        AddToLog("DEBUG: ATS Status: " & bStatus, True)
+        If bStatus Then
             cRegistry.MyITSet("Mod_ATS", "1")
             lblModATS.ToolTipText = String.Format("Advanced Tank Statistics v{0} is activated. Click here to uninstall it.", cRegistry.MyITGet("Version_ATS"))
             lblModATS.ForeColor = System.Drawing.Color.Green
@@ -228,20 +228,20 @@ Partial Public Class ActiveDossierUploader
 #End Region
 
     Public Function HasBattleResultsEnabled() As Boolean
-        Dim BatllsteResultsenabled As String = String.Empty
+        Dim sBattleResultsEnabled As String = String.Empty
 
         Try
-            BatllsteResultsenabled = Registry.CurrentUser.OpenSubKey("Software\ActiveDossierUploader", False).GetValue("EnableBattleResults", -1)
+            sBattleResultsEnabled = Registry.CurrentUser.OpenSubKey("Software\ActiveDossierUploader", False).GetValue("EnableBattleResults", -1)
         Catch ex As Exception
-            BatllsteResultsenabled = -1
+            sBattleResultsEnabled = -1
         End Try
 
-        If BatllsteResultsenabled = -1 Then
+        If sBattleResultsEnabled = -1 Then
             cRegistry.MyITSet("EnableBattleResults", "1")
-            BatllsteResultsenabled = 1
+            sBattleResultsEnabled = 1
         End If
 
-        If BatllsteResultsenabled = 1 Then
+        If sBattleResultsEnabled = 1 Then
             Return True
         Else
             Return False

@@ -100,8 +100,8 @@ Partial Public Class ActiveDossierUploader
     End Sub
 
     Public Function CheckForNulledDossierFile(oFile As FileInfo) As Boolean
-        Dim bFormatError As Boolean
-        bFormatError = False
+        Dim bNotNulled As Boolean
+        bNotNulled = False
         Try
             Dim fs As New FileStream(oFile.FullName, FileMode.Open, FileAccess.Read)
             Dim br As New BinaryReader(fs)
@@ -109,18 +109,17 @@ Partial Public Class ActiveDossierUploader
                 ' Any positive first 64-bit value marks the file as not nulled. Zero, a negative
                 ' value, or a file shorter than 8 bytes (the read throws) leaves the flag False,
                 ' and the file counts as nulled.
-                If br.ReadInt64() > 0 Then bFormatError = True
+                If br.ReadInt64() > 0 Then bNotNulled = True
             Catch ex As Exception
             End Try
 
             br.Close()
             fs.Close()
-            AddToLog("CheckForNulledDossier: " & oFile.Name & ": " & IIf(bFormatError, "File is NOT NULLED", "NULL!"), True)
+            AddToLog("CheckForNulledDossier: " & oFile.Name & ": " & IIf(bNotNulled, "File is NOT NULLED", "NULL!"), True)
         Catch ex As Exception
         End Try
-        ' True means the file is NOT nulled, even though the variable is called bFormatError. Open
-        ' or read failures also return False.
-        Return bFormatError
+        ' True means the file is NOT nulled. Open or read failures also return False.
+        Return bNotNulled
     End Function
 
 #Region "Battle Summary"
@@ -150,8 +149,8 @@ Partial Public Class ActiveDossierUploader
         For Each oScreen As Screen In Screen.AllScreens
             ' Only the top-left corner is tested. The position counts as on screen if it lies in
             ' the working area of any monitor.
-            Dim formRectangle As New Point(iLeft, iTop)
-            If oScreen.WorkingArea.Contains(formRectangle) Then Return True
+            Dim oTopLeft As New Point(iLeft, iTop)
+            If oScreen.WorkingArea.Contains(oTopLeft) Then Return True
         Next
         Return False
     End Function

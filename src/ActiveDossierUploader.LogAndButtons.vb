@@ -320,12 +320,12 @@ Partial Public Class ActiveDossierUploader
         ' deliver a second click meanwhile.
         btnUploadManually.Enabled = False
         AddToLog("DEBUG CLICKED BTNMANUALLY", True)
-        ' b records that the user had gone offline, so both branches below restore offline after
-        ' the attempt.
-        Dim b As Boolean = False
+        ' bOfflineByUser records that the user had gone offline, so both branches below restore
+        ' offline after the attempt.
+        Dim bOfflineByUser As Boolean = False
         If (iOnline = iServerStatus.OfflineByUser) Then
             AddToLog("Temporary leaving Offline by User", False)
-            b = True
+            bOfflineByUser = True
         End If
         FillAndUploadQueues(iSources.Manually, False, False)
         CheckServerStatus()
@@ -338,13 +338,13 @@ Partial Public Class ActiveDossierUploader
         If (Not iOnline = iServerStatus.Online) Then
             AddToLog("Manually uploading not possibile, Server is offline.", False)
             btnUploadManually.Enabled = True
-            If (b) Then
+            If (bOfflineByUser) Then
                 ChangeServerStatus(iServerStatus.OfflineByUser, True)
                 AddToLog("Changed back to Offline by User", False)
             End If
         Else
             UploadFromQueue()
-            If (b) Then
+            If (bOfflineByUser) Then
                 ChangeServerStatus(iServerStatus.OfflineByUser, True)
                 AddToLog("Changed back to Offline by User", False)
             End If
@@ -794,8 +794,8 @@ Partial Public Class ActiveDossierUploader
     ''' <summary>
     ''' Pads single-digit values with a leading zero: 7 gives "07", while 12 stays "12".
     ''' </summary>
-    Public Function EnsureDateTimeString(ByVal oDate As Integer) As String
-        Dim s As String = oDate.ToString
+    Public Function EnsureDateTimeString(ByVal iValue As Integer) As String
+        Dim s As String = iValue.ToString
         If (s.Length = 1) Then
             s = "0" & s
         End If

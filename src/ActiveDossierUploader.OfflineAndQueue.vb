@@ -10,8 +10,8 @@ Partial Public Class ActiveDossierUploader
 
     Public Sub BackupOfflineFile(ByVal sSource As String, ByVal iType As Integer)
         ' Any source path containing one of the sDontCaches strings is never backed up.
-        For Each ex As String In sDontCaches
-            If sSource.Replace("/", "\").Contains(ex) Then
+        For Each sDontCache As String In sDontCaches
+            If sSource.Replace("/", "\").Contains(sDontCache) Then
                 Exit Sub
             End If
         Next
@@ -427,28 +427,28 @@ Partial Public Class ActiveDossierUploader
 
 #Region "Change Queue Values"
     Public Function GetNextEntryFromQueue() As DataRow
-        Dim [oN] As DataRow() = Me.oTableQueue.Select("Status=" & iQueueStatus.Queued & " OR Status=" & iQueueStatus.Error, "Rank ASC")
-        If [oN].Length > 0 Then
-            If CInt([oN](0).Item("Status")) = iQueueStatus.Error Then
+        Dim oRows As DataRow() = Me.oTableQueue.Select("Status=" & iQueueStatus.Queued & " OR Status=" & iQueueStatus.Error, "Rank ASC")
+        If oRows.Length > 0 Then
+            If CInt(oRows(0).Item("Status")) = iQueueStatus.Error Then
                 ' Only the top row is tested. If it is an Error row whose last attempt was less
                 ' than 15 minutes ago, nothing is returned at all. This relies on DateUploaded
                 ' having been set when the row last went to Uploading.
-                If CType([oN](0).Item("DateUploaded"), Date) > DateTime.Now.AddMinutes(-15) Then
+                If CType(oRows(0).Item("DateUploaded"), Date) > DateTime.Now.AddMinutes(-15) Then
                     Return Nothing
                 End If
             End If
         End If
 
 
-        If [oN].Length > 0 Then
+        If oRows.Length > 0 Then
             ' This timestamp drives both the 5-minute timeout in VerifyUploading and the 15-minute
             ' retry wait above.
-            [oN](0).Item("DateUploaded") = DateTime.Now
-            [oN](0).Item("Status") = iQueueStatus.Uploading
-            [oN](0).Item("StatusName") = System.Enum.GetName(GetType(iQueueStatus), iQueueStatus.Uploading)
-            [oN](0).AcceptChanges()
+            oRows(0).Item("DateUploaded") = DateTime.Now
+            oRows(0).Item("Status") = iQueueStatus.Uploading
+            oRows(0).Item("StatusName") = System.Enum.GetName(GetType(iQueueStatus), iQueueStatus.Uploading)
+            oRows(0).AcceptChanges()
             Me.gridQueue.Refresh()
-            Return [oN](0)
+            Return oRows(0)
         Else
             Return Nothing
         End If
@@ -456,9 +456,9 @@ Partial Public Class ActiveDossierUploader
     End Function
 
     Public Function GetUploadingFromQueue() As DataRow
-        Dim [oN] As DataRow() = Me.oTableQueue.Select("Status=" & iQueueStatus.Uploading, "Rank ASC")
-        If [oN].Length > 0 Then
-            Return [oN](0)
+        Dim oRows As DataRow() = Me.oTableQueue.Select("Status=" & iQueueStatus.Uploading, "Rank ASC")
+        If oRows.Length > 0 Then
+            Return oRows(0)
         Else
             Return Nothing
         End If
@@ -540,11 +540,11 @@ Partial Public Class ActiveDossierUploader
             Try
                 ' Only one row is removed per call, the Uploaded row with the lowest rank, so the
                 ' grid keeps about the last 6 uploads. Errors here are ignored.
-                Dim [oN] As DataRow() = Me.oTableQueue.Select("Status=" & iQueueStatus.Uploaded, "Rank ASC")
-                If [oN].Length > 6 Then
+                Dim oRows As DataRow() = Me.oTableQueue.Select("Status=" & iQueueStatus.Uploaded, "Rank ASC")
+                If oRows.Length > 6 Then
                     ' Delete oldest one
-                    [oN](0).Delete()
-                    [oN](0).AcceptChanges()
+                    oRows(0).Delete()
+                    oRows(0).AcceptChanges()
                 End If
             Catch ex As Exception
 

@@ -17,7 +17,7 @@ Partial Public Class ActiveDossierUploader
     ''' stays there until the transfer ends or reports an error.
     ''' </summary>
     Public Sub UploadFromQueue()
-        Dim oFileLast As String = "unknown"
+        Dim sFileLast As String = "unknown"
 
         Try
             If oWebClientQueue IsNot Nothing Then
@@ -93,7 +93,7 @@ Partial Public Class ActiveDossierUploader
                 ResetTimerADU()
                 Exit Sub
             End If
-            oFileLast = oFileInfo.FullName
+            sFileLast = oFileInfo.FullName
 
 
             Dim oBW As BackgroundWorker
@@ -159,7 +159,7 @@ Partial Public Class ActiveDossierUploader
                 End If
             End If
         Catch ex As Exception
-            AddToLog(String.Format("Error occured while uploading file {0}: {1}", oFileLast, ex.Message), False)
+            AddToLog(String.Format("Error occured while uploading file {0}: {1}", sFileLast, ex.Message), False)
         End Try
     End Sub
 
@@ -365,7 +365,7 @@ Partial Public Class ActiveDossierUploader
     End Sub
 
     Public Function GetURLByType(oFileRow As DataRow, sUsername As String, sRealm As String) As Uri
-        Dim siActiveServer As String = "{0}/upload_file/{1}/{2}/{3}/{4}/xml/"
+        Dim sURLFormat As String = "{0}/upload_file/{1}/{2}/{3}/{4}/xml/"
         Dim sToken = cRegistry.MyITGet("Token").Trim
         If sToken.Length < 3 Then
             sToken = "0"
@@ -374,13 +374,13 @@ Partial Public Class ActiveDossierUploader
 
         Select Case CInt(oFileRow("Type"))
             Case iQueueTypes.BattleResult
-                oUriResult = New Uri(String.Format(siActiveServer, sActiveServer(0), "battleresult", sRealm, sUsername, sToken))
+                oUriResult = New Uri(String.Format(sURLFormat, sActiveServer(0), "battleresult", sRealm, sUsername, sToken))
             Case iQueueTypes.Replay
-                oUriResult = New Uri(String.Format(siActiveServer, sActiveServer(0), "replay", sRealm, sUsername, sToken))
+                oUriResult = New Uri(String.Format(sURLFormat, sActiveServer(0), "replay", sRealm, sUsername, sToken))
             Case iQueueTypes.ATS
-                oUriResult = New Uri(String.Format(siActiveServer, sActiveServer(0), "ats", sRealm, sUsername, sToken))
+                oUriResult = New Uri(String.Format(sURLFormat, sActiveServer(0), "ats", sRealm, sUsername, sToken))
             Case Else
-                oUriResult = New Uri(String.Format(siActiveServer, sActiveServer(0), "dossier", sRealm, sUsername, sToken))
+                oUriResult = New Uri(String.Format(sURLFormat, sActiveServer(0), "dossier", sRealm, sUsername, sToken))
         End Select
 
         Return oUriResult
