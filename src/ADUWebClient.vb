@@ -98,7 +98,7 @@ Public Class ADUWebClient : Inherits WebClient
 			request.Proxy.Credentials = CredentialCache.DefaultCredentials
 		End If
 		request.Timeout = _TimeoutMS
-		Return DirectCast(request, WebRequest)
+		Return request
 	End Function
 
 	''' <summary>
@@ -108,8 +108,7 @@ Public Class ADUWebClient : Inherits WebClient
 
 		ActiveDossierUploader.bCancel = False
 		_Cancel = False
-		Dim iHttpStatusCode As Integer = 0
-		Dim iHttpStatusCodeStr As Integer = 0, oSW As New Stopwatch
+		Dim iHttpStatusCode As Integer = 0, oSW As New Stopwatch
 		'''Set .Net Options to upload PUT Methode 
 		System.Net.ServicePointManager.Expect100Continue = False
 		Dim oFileInfo As New FileInfo(oRow("File").ToString)
@@ -145,7 +144,7 @@ Public Class ADUWebClient : Inherits WebClient
 			_ErrorException = ex
 			If Not request Is Nothing Then request = Nothing
 			If Not oFileStream Is Nothing Then oFileStream.Close()
-			Return New String() {1, _Error, iHttpStatusCodeStr, 0}
+			Return New String() {1, _Error, iHttpStatusCode, 0}
 		End Try
 		Dim requestStream As ThrottledStream = Nothing
 		Try
@@ -157,12 +156,11 @@ Public Class ADUWebClient : Inherits WebClient
 			If Not request Is Nothing Then request = Nothing
 			If Not oFileStream Is Nothing Then oFileStream.Close()
 
-			Return New String() {1, _Error, iHttpStatusCodeStr, 0}
+			Return New String() {1, _Error, iHttpStatusCode, 0}
 		End Try
 
 		Dim bBuffer(aiSpeed(1) - 1) As Byte
 		Dim lngBytesRead As Long = 0
-		Dim lngSpeed As Integer = aiSpeed(0)
 
 		''' Start Stopwatch to calculate current speed. 
 		oSW.Start()
@@ -199,7 +197,7 @@ Public Class ADUWebClient : Inherits WebClient
 						If Not requestStream Is Nothing Then
 							requestStream.Close()
 						End If
-						Return New String() {1, "Cancelled", iHttpStatusCodeStr, 0}
+						Return New String() {1, "Cancelled", iHttpStatusCode, 0}
 					End If
 				End If
 				''' Give WinForm an update
@@ -214,7 +212,7 @@ Public Class ADUWebClient : Inherits WebClient
 			If Not request Is Nothing Then request = Nothing
 			If Not oFileStream Is Nothing Then oFileStream.Close()
 
-			Return New String() {1, _Error, iHttpStatusCodeStr, 0}
+			Return New String() {1, _Error, iHttpStatusCode, 0}
 		End Try
 		''' Protect if current Speed is under 1 kb/s
 		If _CurrentSpeed < 1 Then
@@ -222,14 +220,14 @@ Public Class ADUWebClient : Inherits WebClient
 			_CurrentSpeed = (oFileInfo.Length / oSW.Elapsed.TotalSeconds) / 1024
 		End If
 		oSW.Stop()
-		Dim strServerResponseJSON As String = String.Empty
+		Dim sServerResponse As String = String.Empty
 		Try
 			' GetResponse completes the PUT; a non-success status raises an exception, so the
 			' status code is only set on success.
 			Using response As HttpWebResponse = DirectCast(request.GetResponse(), HttpWebResponse)
-				iHttpStatusCodeStr = response.StatusCode
+				iHttpStatusCode = response.StatusCode
 				Using reader As StreamReader = New StreamReader(response.GetResponseStream())
-					strServerResponseJSON = reader.ReadToEnd().Trim()
+					sServerResponse = reader.ReadToEnd().Trim()
 				End Using
 			End Using
 		Catch ex As Exception
@@ -237,12 +235,11 @@ Public Class ADUWebClient : Inherits WebClient
 			_ErrorException = ex
 			If Not request Is Nothing Then request = Nothing
 			If Not oFileStream Is Nothing Then oFileStream.Close()
-			Return New String() {1, _Error, iHttpStatusCodeStr, 0}
+			Return New String() {1, _Error, iHttpStatusCode, 0}
 		End Try
 		If Not request Is Nothing Then request = Nothing
 		If Not oFileStream Is Nothing Then oFileStream.Close()
-		Dim sResponse As String = strServerResponseJSON
-		Return New String() {iHttpStatusCode, sResponse.Trim(), iHttpStatusCodeStr, _CurrentSpeed}
+		Return New String() {0, sServerResponse.Trim(), iHttpStatusCode, _CurrentSpeed}
 
 	End Function
 End Class

@@ -19,7 +19,6 @@ Partial Public Class ActiveDossierUploader
         oFs = New FileStream(oFile.FullName, FileMode.Open, FileAccess.Read)
         oRead = New BinaryReader(oFs)
 
-        Dim sResult As String = String.Empty
         Dim bNotNulled As Boolean = False
 
         ' True means at least one of the first 10 bytes is non-zero; a read error leaves the
@@ -53,11 +52,7 @@ Partial Public Class ActiveDossierUploader
             Return sReturn
         End If
 
-        Dim sFile As String = sFolder
-
-        Dim oEnc As System.Text.Encoding = System.Text.Encoding.UTF8
-
-        sFile = oEnc.GetString(TextStringToByteArray(ByteArrayToTextString(Base32.FromBase32String(sFile))))
+        Dim sFile As String = System.Text.Encoding.UTF8.GetString(TextStringToByteArray(ByteArrayToTextString(Base32.FromBase32String(sFolder))))
         If sFile.Contains(";") Then
             sReturn = sFile.Split(";")
         End If
@@ -89,7 +84,6 @@ Partial Public Class ActiveDossierUploader
         Dim oUserData() As String = GetNameFromDossier(GetDossierFile.Name, False, True)
 
         Dim sBaseDir As String = Environ("APPDATA") & "\Wargaming.net\WorldOfTanks\" & "battle_results"
-        Dim sDirectory As String = String.Empty
         Dim sUserTarget As String = oUserData(1) & ";"
 
         If (Not Directory.Exists(sBaseDir)) Then Return Nothing
@@ -250,8 +244,7 @@ Partial Public Class ActiveDossierUploader
 
         sFile = FilterLogins(sFile)
 
-        Dim sRealm As String = "unknown"
-        sRealm = GetNameFromDossier(sFile, True, True)(0)
+        Dim sRealm As String = GetNameFromDossier(sFile, True, True)(0)
 
         If sRealm.Contains(":") Then
             sRealm = sRealm.Substring(0, sRealm.LastIndexOf(":"))
@@ -699,8 +692,7 @@ Partial Public Class ActiveDossierUploader
     End Function
 
     Public Function HasWoWSReplaysEnabled() As Boolean
-        Dim bReturn As Boolean = False
-        Return bReturn
+        Return False
     End Function
 
     Public Function IsValidReplay(ByVal oFile As FileInfo, ByVal bCheckBR As Boolean) As Boolean

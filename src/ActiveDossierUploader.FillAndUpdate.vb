@@ -128,14 +128,14 @@ Partial Public Class ActiveDossierUploader
     End Sub
 
     Public Sub oWebAutoUpdate_DownloadProgressChanged(ByVal sender As Object, ByVal e As System.Net.DownloadProgressChangedEventArgs) Handles oWebAutoUpdate.DownloadProgressChanged
-        Dim percent As Object = Convert.ToInt32(Math.Floor(CDec(CInt(e.BytesReceived / e.TotalBytesToReceive * 100)) / 10) * 10)
+        Dim iPercent As Integer = Math.Floor(CInt(e.BytesReceived / e.TotalBytesToReceive * 100) / 10) * 10
 
-        If Not iOldPercent = percent Then
-            If (percent = 50) Then
-                AddToLog("Downloading new ActiveDossierUploader.exe, " & percent & "%", False)
+        If Not iOldPercent = iPercent Then
+            If (iPercent = 50) Then
+                AddToLog("Downloading new ActiveDossierUploader.exe, " & iPercent & "%", False)
             End If
 
-            iOldPercent = percent
+            iOldPercent = iPercent
         End If
 
         Threading.Thread.Sleep(250)
@@ -212,8 +212,7 @@ Partial Public Class ActiveDossierUploader
         End If
 
         Dim FInfo As New FileInfo(sSource)
-        Dim sDestination As String = FInfo.Name
-        sDestination = String.Format("{0}\ADU_{1}", sBackupDirectory, FInfo.Name)
+        Dim sDestination As String = String.Format("{0}\ADU_{1}", sBackupDirectory, FInfo.Name)
         If iType = iQueueTypes.Log_File Then sDestination = String.Format("{0}\ADU_{1}{2}{3}_{4}{5}{6}_{7}", sBackupDirectory, FInfo.LastWriteTime.Year, EnsureDateTimeString(FInfo.LastWriteTime.Month), EnsureDateTimeString(FInfo.LastWriteTime.Day), EnsureDateTimeString(FInfo.LastWriteTime.Hour), EnsureDateTimeString(FInfo.LastWriteTime.Minute), EnsureDateTimeString(FInfo.LastWriteTime.Second), FInfo.Name)
 
         If Not File.Exists(sDestination) Then
@@ -221,7 +220,7 @@ Partial Public Class ActiveDossierUploader
                 AddToLog("Creating backup for " & FInfo.Name, False)
                 File.Copy(sSource, sDestination)
             Catch ex As Exception
-                AddToLog("Error: Cannot create backup " & New String(ex.Message.ToCharArray), False)
+                AddToLog("Error: Cannot create backup " & ex.Message, False)
             End Try
         End If
     End Sub

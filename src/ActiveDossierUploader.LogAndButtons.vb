@@ -593,7 +593,7 @@ Partial Public Class ActiveDossierUploader
         tsOpen.Image = My.Resources.chart_line_16
         AddHandler tsOpen.Click, AddressOf oOpenGUI_Click
         oContextMenue.Items.Add(tsOpen)
-        tsOpen.Enabled = IIf(Me.Visible, False, True)
+        tsOpen.Enabled = Not Me.Visible
         oContextMenue.Items.Add("-")
 
         If (iOnline = iServerStatus.Online) Then

@@ -417,8 +417,6 @@ Partial Public Class ActiveDossierUploader
             AddToLog("File added for upload: " & sShortname, False)
             AddToLog("File added for upload: " & objFileInfo.FullName & IIf(sFile.Replace("/", "\").Contains("\OfflineBackup\"), " - offline", String.Empty), True)
         End If
-        If Not (HasItemsInQueue(iQueueStatus.Uploading) Or HasItemsInQueue(iQueueStatus.Error)) Then
-        End If
 
     End Sub
 
@@ -615,7 +613,7 @@ Partial Public Class ActiveDossierUploader
 
     Public Function HasItemsInQueue() As Boolean
         ' Error rows count as pending even while still inside their 15-minute retry wait.
-        If 0 + Me.oTableQueue.Select("Status=" & iQueueStatus.Queued).Length + Me.oTableQueue.Select("Status=" & iQueueStatus.Error).Length > 0 Then
+        If Me.oTableQueue.Select("Status=" & iQueueStatus.Queued).Length + Me.oTableQueue.Select("Status=" & iQueueStatus.Error).Length > 0 Then
             Return True
         Else
             Return False
@@ -623,10 +621,8 @@ Partial Public Class ActiveDossierUploader
     End Function
 
     Public Function GetTypeItemCountFromQueue(ByVal iType As Integer) As Integer
-        Dim iResult As Integer = 0 + _
-        Me.oTableQueue.Select("Type=" & iType & " AND Status=" & iQueueStatus.Queued).Length + _
+        Return Me.oTableQueue.Select("Type=" & iType & " AND Status=" & iQueueStatus.Queued).Length + _
         Me.oTableQueue.Select("Type=" & iType & " AND Status=" & iQueueStatus.Error).Length
-        Return iResult
     End Function
 
     ''' <summary>

@@ -170,8 +170,6 @@ Partial Public Class ActiveDossierUploader
         ' argument back to the completed handler.
         oGlobalRow = oRow
 
-        Dim fiFile As FileInfo = New FileInfo(oRow("File").ToString)
-
         ' UploadFile_Completed never reads e.Cancelled, so this flag does not change how the
         ' response is processed.
         e.Cancel = True
@@ -457,7 +455,6 @@ Partial Public Class ActiveDossierUploader
     Public Sub DoReadSentFile(sFile As String, bArchive As Boolean)
         If File.Exists(sFile) Then
             Dim reader As StreamReader = New StreamReader(sFile, System.Text.Encoding.Default)
-            Dim iCount As Integer = 0
             Dim sMD5 As String
             While Not reader.EndOfStream
                 sMD5 = reader.ReadLine.Trim
@@ -468,7 +465,6 @@ Partial Public Class ActiveDossierUploader
                 ' Stored hashes are upper case, so HasFileBeenSent matches only upper-case
                 ' input.
                 sMD5 = sMD5.ToUpper
-                iCount = iCount + 1
                 oSentFiles.LoadDataRow(New Object() {sMD5}, True)
             End While
             reader.Close()

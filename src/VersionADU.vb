@@ -21,7 +21,7 @@ Class VersionADU
     Public Function CheckForNewVersion() As String
         'This function is to check for new version of ADU via xml file...
         Dim oWebDLClientUri As System.Uri
-        Dim sOutput As String, replyContent As String
+        Dim sOutput As String
 
         'first, delete the local file if it is there locally
         ActiveDossierUploader.DeleteFile(ActiveDossierUploader.sVersionADULocal)
@@ -38,7 +38,6 @@ Class VersionADU
         End Try
 
         sOutput = String.Empty
-        replyContent = String.Empty
 
         If Not File.Exists(ActiveDossierUploader.sVersionADULocal) Then
             'The file is not there, we can't check for update, so it will do nothing

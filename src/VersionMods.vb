@@ -33,8 +33,6 @@ Friend Class VersionMods
             bDownloadError = True
         End Try
 
-        Dim sResponse As String = String.Empty
-
         If Not (System.IO.File.Exists(ActiveDossierUploader.sVersionModsLocal)) Then
             bDownloadError = True
         End If
