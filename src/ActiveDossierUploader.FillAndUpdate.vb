@@ -12,13 +12,6 @@ Imports System.Net
 Partial Public Class ActiveDossierUploader
     Inherits System.Windows.Forms.Form
 
-#Region "Members"
-
-#End Region
-
-#Region "Controls"
-#End Region
-
 #Region "Fill Queues"
 
 

@@ -3,14 +3,6 @@ Imports System.IO
 Partial Public Class ActiveDossierUploader
     Inherits System.Windows.Forms.Form
 
-#Region "Upload From Queue"
-
-
-#End Region
-
-#Region "Summary Stats"
-#End Region
-
     Public Sub FillAndUploadQueues(ByVal iSource As Integer, ByVal bError As Boolean, ByVal bOverride As Boolean)
         AddToLog("DEBUG FILL AND UPLOAD START >>>>>>>>>>>> ", True)
         AddToLog("DEBUG FILL AND UPLOAD " & [Enum].GetName(GetType(iSources), iSource) & " " & bError, True)

@@ -2,10 +2,6 @@ Imports System.IO
 Partial Public Class ActiveDossierUploader
     Inherits System.Windows.Forms.Form
 
-#Region "Initailize Variables"
-
-#End Region
-
 #Region "Timer Offline checking"
 
     Public Sub BackupOfflineFile(ByVal sSource As String, ByVal iType As Integer)
