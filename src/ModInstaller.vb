@@ -147,7 +147,7 @@ Public Class ModInstaller
             ' Files with DeleteOnUninstall other than 1 stay on disk.
             Dim aRows As DataRow() = oModTable.Select("Name='" & sMod & "' AND WoTVersion='" & sWoTVersion & "' AND DeleteOnUninstall=1")
             For Each oRow As DataRow In aRows
-                DeleteATSFile(oRow)
+                DeleteModFile(oRow)
             Next
         Next
 
@@ -180,7 +180,7 @@ Public Class ModInstaller
             Dim iInstalled As Integer = 0
             Dim aRows As DataRow() = oModTable.Select("Name='" & sMod & "' AND WoTVersion='" & sWoTVersion & "'")
             For Each oRow As DataRow In aRows
-                iInstalled += CheckATSFile(oRow)
+                iInstalled += CheckModFile(oRow)
             Next
             ' A folder with no matching rows counts as complete. The first incomplete folder ends
             ' the loop with False.
@@ -211,7 +211,7 @@ Public Class ModInstaller
 
     End Function
 
-    Public Function CheckATSFile(ByVal oRow As DataRow) As Integer
+    Public Function CheckModFile(ByVal oRow As DataRow) As Integer
 
         Dim sWoTBase As String = ActiveDossierUploader.GetWoTRoot(False)
         Dim sTarget As String = String.Format("{0}\res_mods\{1}\{2}\{3}", sWoTBase, oRow("WoTVersion").ToString, oRow("Path").ToString, oRow("Filename").ToString)
@@ -231,7 +231,7 @@ Public Class ModInstaller
     ''' <summary>
     ''' Returns 0 in every case, so callers cannot count failures.
     ''' </summary>
-    Public Function DeleteATSFile(ByVal oRow As DataRow) As Integer
+    Public Function DeleteModFile(ByVal oRow As DataRow) As Integer
 
         Dim sWoTBase As String = ActiveDossierUploader.GetWoTRoot(False)
         Dim sTarget As String = String.Format("{0}\res_mods\{1}\{2}\{3}", sWoTBase, oRow("WoTVersion").ToString, oRow("Path").ToString, oRow("Filename").ToString)
